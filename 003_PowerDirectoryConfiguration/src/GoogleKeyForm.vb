@@ -1,0 +1,46 @@
+Option Strict Off
+Option Explicit On
+Public Class GoogleKeyForm
+    Private Sub llGoogle_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llGooglePremier.LinkClicked
+
+        Try
+            ' Failures to open the browser are ignored.
+            Process.Start("http://code.google.com/apis/maps/documentation/premier/")
+        Catch
+        End Try
+    End Sub
+    Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
+        Me.Close()
+    End Sub
+
+    Private Sub GoogleKeyForm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        ' Runs on every close, including Escape and the title bar, so the trimmed box text always
+        ' replaces the stored key.
+        SettingsBS.GoogleKey = txtGoogleKey.Text.Trim
+    End Sub
+
+    Private Sub llGoogleUsage_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llGoogleUsage.LinkClicked
+        Try
+            Process.Start("http://code.google.com/apis/maps/documentation/directions/")
+        Catch
+        End Try
+    End Sub
+
+    Private Sub GoogleKeyForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Try
+            ' Any failed lookup skips the rest; if it fails here the box stays empty and closing
+            ' then stores an empty key.
+            Me.Text = arrRes(SettingsBS.resvar, 1875)
+
+            txtGoogleKey.Text = SettingsBS.GoogleKey
+
+            lblGoogleKey.Text = arrRes(SettingsBS.resvar, 1875) & ":"
+            lblComment.Text = arrRes(SettingsBS.resvar, 1876)
+            llGoogleUsage.Text = arrRes(SettingsBS.resvar, 1877)
+            llGooglePremier.Text = arrRes(SettingsBS.resvar, 1895)
+            cmdClose.Text = arrRes(SettingsBS.resvar, 32)
+        Catch
+        End Try
+    End Sub
+
+End Class

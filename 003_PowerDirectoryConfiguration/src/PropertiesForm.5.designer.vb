@@ -1,0 +1,66 @@
+Partial Class PropertiesForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents OK_Button As System.Windows.Forms.Button
+    Friend WithEvents Cancel_Button As System.Windows.Forms.Button
+    Friend WithEvents OpenFileDialogPhonebook As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents Panel_NumberingPlan As System.Windows.Forms.Panel
+    Friend WithEvents Panel_Bottom As System.Windows.Forms.Panel
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents TreeView1 As System.Windows.Forms.TreeView
+    Friend WithEvents Numberingplan_grpNumbers As System.Windows.Forms.GroupBox
+    Friend WithEvents Numberingplan_lblCountry As System.Windows.Forms.Label
+    Friend WithEvents Numberingplan_lblArea As System.Windows.Forms.Label
+    Friend WithEvents Numberingplan_cboCountry As System.Windows.Forms.ComboBox
+    Friend WithEvents Numberingplan_txtArea As System.Windows.Forms.TextBox
+    Friend WithEvents Numberingplan_txtArea2 As System.Windows.Forms.TextBox
+    Friend WithEvents Numberingplan_lblArea2 As System.Windows.Forms.Label
+    Friend WithEvents Numberingplan_txtNational As System.Windows.Forms.TextBox
+    Friend WithEvents Numberingplan_lblNational As System.Windows.Forms.Label
+    Friend WithEvents Numberingplan_txtInternational As System.Windows.Forms.TextBox
+    Friend WithEvents Numberingplan_lblInternational As System.Windows.Forms.Label
+    Friend WithEvents Numberingplan_txtAccess As System.Windows.Forms.TextBox
+    Friend WithEvents Numberingplan_lblAccess As System.Windows.Forms.Label
+    Friend WithEvents Numberingplan_txtSubscriber As System.Windows.Forms.TextBox
+    Friend WithEvents Numberingplan_lblSubscriber As System.Windows.Forms.Label
+    Friend WithEvents Numberingplan_txtMaxDigits As System.Windows.Forms.TextBox
+    Friend WithEvents Numberingplan_lblMaxDigits As System.Windows.Forms.Label
+    Friend WithEvents Numberingplan_lblComplete As System.Windows.Forms.Label
+    Friend WithEvents Numberingplan_cboComplete As System.Windows.Forms.ComboBox
+    Friend WithEvents Numberingplan_lblAccessDelivered As System.Windows.Forms.Label
+    Friend WithEvents Numberingplan_cboAccessDelivered As System.Windows.Forms.ComboBox
+    Friend WithEvents Numberingplan_grpEmergency As System.Windows.Forms.GroupBox
+    Friend WithEvents NumberingPlan_cmdRemove As System.Windows.Forms.Button
+    Friend WithEvents NumberingPlan_cmdAdd As System.Windows.Forms.Button
+    Friend WithEvents NumberingPlan_txtEmergencyNew As System.Windows.Forms.TextBox
+    Friend WithEvents NumberingPlan_EmergencyList As System.Windows.Forms.ListBox
+    Friend WithEvents Numberingplan_lblEmergencyNew As System.Windows.Forms.Label
+    Friend WithEvents Numberingplan_lblEmergencyList As System.Windows.Forms.Label
+    Friend WithEvents Numberingplan_lblMobile As System.Windows.Forms.Label
+    Friend WithEvents Numberingplan_txtMobile As System.Windows.Forms.TextBox
+    Friend WithEvents Panel_Password As System.Windows.Forms.Panel
+    Friend WithEvents Password_grpUser As System.Windows.Forms.GroupBox
+    Friend WithEvents Password_grpSuperUser As System.Windows.Forms.GroupBox
+    Friend WithEvents Password_lblUserNewConfirm As System.Windows.Forms.Label
+    Friend WithEvents Password_lblUserNew As System.Windows.Forms.Label
+    Friend WithEvents Password_lblUser As System.Windows.Forms.Label
+    Friend WithEvents Password_txtUserNewConfirm As System.Windows.Forms.TextBox
+    Friend WithEvents Password_txtUserNew As System.Windows.Forms.TextBox
+    Friend WithEvents Password_txtUser As System.Windows.Forms.TextBox
+    Friend WithEvents Password_cmdUserOK As System.Windows.Forms.Button
+    Friend WithEvents Password_cmdUserChange As System.Windows.Forms.Button
+    Friend WithEvents Password_cmdSuperUserOK As System.Windows.Forms.Button
+    Friend WithEvents Password_lblSuperUserNewConfirm As System.Windows.Forms.Label
+    Friend WithEvents Password_lblSuperUserNew As System.Windows.Forms.Label
+    Friend WithEvents Password_lblSuperUser As System.Windows.Forms.Label
+    Friend WithEvents Password_txtSuperUserNewConfirm As System.Windows.Forms.TextBox
+    Friend WithEvents Password_txtSuperUserNew As System.Windows.Forms.TextBox
+    Friend WithEvents Password_txtSuperUser As System.Windows.Forms.TextBox
+    Friend WithEvents Password_cmdSuperUserChange As System.Windows.Forms.Button
+    Friend WithEvents Profile_ContextMenuStrip As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents AddNewProfileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents RemoveProfileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+
+End Class
