@@ -7,7 +7,7 @@ Module modResourceAddIn
     ''' Row is the language, taken from the first digit of a resource line, so only rows 0 to 9 are
     ''' filled from the file.
     ''' </summary>
-    Public arrRes(20, 100) As String
+    Public arrRes(20, 101) As String
 
     ''' <summary>
     ''' Clearing follows the open, so a missing file leaves the previous strings in place.
@@ -133,7 +133,7 @@ Module modResourceAddIn
 
 
                     ' Layout is row digit, four column digits, one separator, then text: 10012
-                    ' "Dial" sets arrRes(1, 12) to Dial. Short lines or columns above 100 throw
+                    ' "Dial" sets arrRes(1, 12) to Dial. Short lines or columns above 101 throw
                     ' and are dropped.
                     AtRowFound = Val(lineIniFile.Substring(0, 1))
                     AtColFound = Val(lineIniFile.Substring(1, 4))

@@ -47,7 +47,7 @@ Public Class PDCommon
             Else
                 SetupWindow.Location = WindowPos
             End If
-            CorrectWindowsPosition(SearchResultWindow)
+            CorrectWindowsPosition(SetupWindow)
             ' Modal, so the call returns only after the dialog closes.
             SetupWindow.ShowDialog()
         Catch
@@ -97,6 +97,10 @@ Public Class PDCommon
         WTAI = 4
         TAPI = 5
         TSAPI = 6
+        WEBREQUEST = FREE
+        POWERDIRECTORY = MX_ONE
+        CALLVIABACKSTAGE = BACKSTAGE
+        REMOTEDIAL = TSAPI
     End Enum
 
     ''' <summary>

@@ -167,7 +167,7 @@ Public Class SetupForm
             TabDial.Text = arrRes(res, 24)
             TabInfo.Text = arrRes(res, 33)
             lblDialMethod.Text = arrRes(res, 24) & ":"
-            lblServer.Text = arrRes(res, 26) & ":"
+            lblDialServer.Text = arrRes(res, 26) & ":"
             lblDialParams.Text = arrRes(res, 27) & ":"
             lblInfo.Text = arrRes(res, 33)
             lblInfo.Text = arrRes(res, 34)
@@ -258,6 +258,19 @@ Public Class SetupForm
             myPen.DashPattern = New Single() {1.0F, 1.0F}
             e.Graphics.DrawRectangle(myPen, srect)
         Catch ex As Exception
+        End Try
+    End Sub
+
+    Friend WithEvents TimerLaunchWebPage As New System.Windows.Forms.Timer
+
+    ''' <summary>
+    ''' Started by llInfo after the dialog closes: opens a mail to the address the link shows.
+    ''' </summary>
+    Private Sub TimerLaunchWebPage_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerLaunchWebPage.Tick
+        TimerLaunchWebPage.Stop()
+        Try
+            System.Diagnostics.Process.Start("mailto:" & llInfo.Text)
+        Catch
         End Try
     End Sub
 

@@ -24,6 +24,8 @@ Friend Module modOLAddIn
 
     Public SettingsINI As New clsSettingsINI
     Public ServerSettingsINI As New clsServerSettingsINI
+    Public SetupWindow As SetupForm
+    Public SearchResultWindow As SearchResultForm
 
 
     Public appPath, appPathData, AddInFilePath, WinDir, WinSystem32Dir As String
@@ -35,7 +37,7 @@ Friend Module modOLAddIn
 
 
         Try
-            UDP1.UDP_Send("192.168.200.41", 2631, "LOOKUPPDSERVER")
+            UDP1.UDP_Send(If(SettingsINI.DetectServerAddress.Length > 0, SettingsINI.DetectServerAddress, "192.168.200.41"), 2631, "LOOKUPPDSERVER")
         Catch : End Try
 
 
@@ -286,6 +288,7 @@ Friend Module modOLAddIn
             myINI.WriteLine("HotkeyShiftClear=" & SettingsINI.hotkeyshiftclearvar)
             myINI.WriteLine("HotkeySearch=" & SettingsINI.hotkeycodesearchvar)
             myINI.WriteLine("HotkeyShiftSearch=" & SettingsINI.hotkeyshiftsearchvar)
+            myINI.WriteLine("DetectServerAddress=" & SettingsINI.DetectServerAddress)
 
             myINI.Close()
 
@@ -339,6 +342,8 @@ Friend Module modOLAddIn
                                 SettingsINI.hotkeycodesearchvar = Right(strText, Len(strText) - Pos)
                             Case "HOTKEYSHIFTSEARCH="
                                 SettingsINI.hotkeyshiftsearchvar = Val(Right(strText, Len(strText) - Pos))
+                            Case "DETECTSERVERADDRESS="
+                                SettingsINI.DetectServerAddress = Right(strText, Len(strText) - Pos)
                         End Select
                     End If
                 Catch ex As Exception

@@ -235,7 +235,7 @@ Public Class clsUDP2
         'Retrieve a byte array based on the source text
         Dim ByteSourceText As Byte() = Ue.GetBytes(SourceText)
         'Instantiate an MD5 Provider object
-        Dim Md5 As New Security.Cryptography.MD5CryptoServiceProvider()
+        Dim Md5 As New System.Security.Cryptography.MD5CryptoServiceProvider()
         'Compute the hash value from the source
         Dim ByteHash As Byte() = Md5.ComputeHash(ByteSourceText)
         'And convert it to String format for return
@@ -251,7 +251,7 @@ Public Class clsUDP2
 
     Public Function ComputeMD5(ByVal str As String, ByVal encoding As Encoding) As String
         Dim value As Byte() = encoding.GetBytes(str)
-        Dim md5Crypto As New Security.Cryptography.MD5CryptoServiceProvider()
+        Dim md5Crypto As New System.Security.Cryptography.MD5CryptoServiceProvider()
         Dim hash As Byte() = md5Crypto.ComputeHash(value)
         ' With ISO-8859-1, each of the 16 hash bytes becomes one character, giving a
         ' 16-character string.
