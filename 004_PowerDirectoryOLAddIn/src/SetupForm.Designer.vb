@@ -22,6 +22,8 @@ Partial Class SetupForm
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Me.TimerLaunchWebPage = New System.Windows.Forms.Timer(Me.components)
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel
         Me.OK_Button = New System.Windows.Forms.Button
         Me.Cancel_Button = New System.Windows.Forms.Button
@@ -372,5 +374,6 @@ Partial Class SetupForm
     Friend WithEvents lblInfo As System.Windows.Forms.Label
     Friend WithEvents lblVersion As System.Windows.Forms.Label
     Friend WithEvents cboTAPI As System.Windows.Forms.ComboBox
+    Friend WithEvents TimerLaunchWebPage As System.Windows.Forms.Timer
 
 End Class

@@ -12,6 +12,11 @@ Public Class SetupForm
         TAPI = 5
         TSAPI = 6
         NONE = -1
+        VBS = FREE
+        CallBack = MX_ONE
+        HotKey = BACKSTAGE
+        WTAITEL = WTAI
+        LXF = TSAPI
     End Enum
 
     ''' <summary>

@@ -76,7 +76,7 @@ Module modOLAddIn
         Catch : End Try
 
         Try
-            UDP1.UDP_Send("255.255.255.255", 2631, "LOOKUPPDSERVER")
+            UDP1.UDP_Send(If(SettingsINI.DetectServerAddress.Length > 0, SettingsINI.DetectServerAddress, "255.255.255.255"), 2631, "LOOKUPPDSERVER")
         Catch : End Try
 
     End Sub
@@ -346,7 +346,7 @@ Module modOLAddIn
         Try
 
             If oList.Count > 0 Then
-                objInsp = control.Context
+                objInsp = TryCast(control.Context, Microsoft.Office.Interop.Outlook.Inspector)
 
                 SearchResultWindow = Nothing
                 SearchResultWindow = New SearchResultForm
@@ -727,6 +727,7 @@ Module modOLAddIn
             StreamWriter.WriteLine("HotkeyShiftClear=" & SettingsINI.hotkeyshiftclearvar)
             StreamWriter.WriteLine("HotkeySearch=" & SettingsINI.hotkeycodesearchvar)
             StreamWriter.WriteLine("HotkeyShiftSearch=" & SettingsINI.hotkeyshiftsearchvar)
+            If SettingsINI.DetectServerAddress.Length > 0 Then StreamWriter.WriteLine("DetectServerAddress=" & SettingsINI.DetectServerAddress)
             StreamWriter.Close()
 
         Catch ex As Exception
@@ -753,7 +754,7 @@ Module modOLAddIn
                     STreamReader.Close()
                 End If
             Catch : End Try
-            math = Split(strSettings, vbNewLine)
+            math = Split(Replace(strSettings, vbCrLf, vbLf), vbLf)
             For Each SplitText In math
                 strZeile = SplitText
                 strZeile = strZeile.Trim
@@ -786,6 +787,8 @@ Module modOLAddIn
                                 SettingsINI.hotkeycodesearchvar = Right(strZeile, Len(strZeile) - mid)
                             Case "HOTKEYSHIFTSEARCH="
                                 SettingsINI.hotkeyshiftsearchvar = Val(Right(strZeile, Len(strZeile) - mid))
+                            Case "DETECTSERVERADDRESS="
+                                SettingsINI.DetectServerAddress = Right(strZeile, strZeile.Length - mid)
                         End Select
                     End If
                 Catch ex As Exception
