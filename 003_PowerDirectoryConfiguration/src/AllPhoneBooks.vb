@@ -42,6 +42,51 @@ Public Class AllPhoneBooks
         ODBC = 14
         MSExchange = 15
         [Google] = 16
+        ' Other names the pages use for the same sources.
+        URL = Web
+        LotusNotes = LotusNotesContacts
+        MicrosoftOutlookDotNET = DavidContacts
+        MicrosoftSQLServer = SQL
+        MicrosoftExcel = Excel
+        MicrosoftAccess = Access
+        MicrosoftExchange = MSExchange
+        dataSourceLDAP = LDAP
+        dataSourceODBC = ODBC
+        dataSourceActiveSQLDatabase = SQL
+        dataSourceActiveSQLTable = SQL
+        dataSourceActiveSQLRemote = SQL
+        dataSourceMSExchange = MSExchange
+        ' Sources this program has no page for; their numbers meet no stored value.
+        LinkedTSACD = 101
+        LinkedTSARC = 102
+        dataSourcePOM = 103
+        dataSourceVirtual = 104
+        dataSourceRest = 105
+        GoogleCallerID = 106
+        GoogleContactsCalendar = 107
+        iPhone = 108
+        LDAPWBAuth = 109
+        LocalTemplate = 110
+        SugarCRM = 111
+        SFDC = 112
+        vCard = 113
+        vCardBatch = 114
+    End Enum
+
+    ''' <summary>
+    ''' Saved as _MSExchangeMethod.
+    ''' </summary>
+    Public Enum enumMSExchangeMethod
+        ADODB = 0
+        EWS = 1
+    End Enum
+
+    ''' <summary>
+    ''' Saved as _MSExchangeFolderType: the first radio button (0) is PublicFolder.
+    ''' </summary>
+    Public Enum enumMsExchangeFolderType
+        PublicFolder = 0
+        User = 1
     End Enum
 
     ''' <summary>
@@ -60,6 +105,8 @@ Public Class AllPhoneBooks
         Intern = 5      'Internal number of company
         Queue = 6       'Queue
         Upgradeable = 7 'Intern Number, but more to be dialed if no free internal line
+        Off = Business  'office number
+        AVD = Queue     'automatic call distribution
     End Enum
 
     ''' <summary>
@@ -366,6 +413,9 @@ Public Class AllPhoneBooks
 
         '''<summary>Unternehmen</summary>
         Public Company As String = ""
+
+        '''<summary>Name of the book the record came from</summary>
+        Public DataWebSource As String = ""
 
         '''<summary>Nummer (optional mit Analysedaten)</summary>
         Public Number As String = ""

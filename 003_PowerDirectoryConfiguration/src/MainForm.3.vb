@@ -413,6 +413,7 @@ Partial Public Class MainForm
         Start_LoadAllPhonebooks()
         Start_GUIGetSizeAndPositionOfWindows()
         Start_OtherParameters()
+        Start_AutoStartConnection()
 
         Try
         Catch

@@ -48,7 +48,7 @@ Partial Public Class PropertiesForm
     Private Sub cboDialMethod_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Feature_cboDialMethod.SelectedIndexChanged
         ' The combo's item order must match the numeric values of enumDialMethod, because the
         ' index is cast straight to the enum.
-        ComposeParams(CType(Feature_cboDialMethod.SelectedIndex, enumDialMethod))
+        ComposeParams(CType(Feature_cboDialMethod.SelectedIndex - 1, enumDialMethod))
     End Sub
 
 

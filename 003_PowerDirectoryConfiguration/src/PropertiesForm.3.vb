@@ -242,7 +242,7 @@ Partial Public Class PropertiesForm
             If radSubmitPOST.Checked = True Then SettingsBS.strSubmitMethod = "POST"
 
             ' Get The items of ListBox.
-            Dim arrIPAddresses(lstIPAddresses.Items.Count) As String
+            Dim arrIPAddresses(lstIPAddresses.Items.Count - 1) As String
             For intI As Integer = 0 To lstIPAddresses.Items.Count - 1
                 arrIPAddresses(intI) = lstIPAddresses.Items.Item(intI)
             Next
@@ -354,6 +354,7 @@ Partial Public Class PropertiesForm
                     TraceWindow.TopLevel = False
                     TraceWindow.Dock = DockStyle.Fill
                     TraceWindow.Parent = pnl
+                    pnl.Visible = True
                     TraceWindow.Visible = True
                     TraceWindow.Cursor = Cursors.Default
                     TraceWindow.Refresh()

@@ -85,6 +85,7 @@ Partial Public Module modApplication
             rkCounties.Close()
         Catch
         End Try
+        If myCombo.Items.Count = 0 Then myCombo.Items.AddRange(GetCountryList.ToArray)
         Try
             strTmp = ""
             rkCounties.Close()

@@ -81,6 +81,71 @@ Public Class AllDepartments
         Return Nothing
     End Function
 
+    ''' <summary>
+    ''' The [Department] lines of the ini, one per department:
+    ''' Department=ID||Name||UseNumberPlan||SMSMobile||OwnPublic||MaxDigitInternalNumber||LineAccess||
+    ''' PredigitsInternational||PredigitsNational||AreaCode||AreaCodeAlternative||CountryCode||
+    ''' CountryCodeName||CutAccessCode||MakeFullNumber (the yes/no values through yesno).
+    ''' </summary>
+    Public Function Create_INIString() As String
+        Dim arrLines As New List(Of String)
+        For Each depX As clsDepartment In arrDepartments
+            With depX.NumberPlan
+                arrLines.Add("Department=" & String.Join("||", New String() {CStr(depX.ListID), depX.Name, clsGeneral.yesno(depX.useNumberPlan),
+                    .strSMSMobile, .strOwnPublic, CStr(.intMaxDigitInternalNumber), .strLineAccess, .strPredigitsInternational,
+                    .strPredigitsNational, .strAreaCode, .strAreaCodeAlternative, .strCountryCode, .strCountryCodeName,
+                    clsGeneral.yesno(.boolCutAccessCode), clsGeneral.yesno(.boolMakeFullNumber)}))
+            End With
+        Next
+        Return String.Join(vbCrLf, arrLines.ToArray)
+    End Function
+
+    ''' <summary>
+    ''' Index of the combo entry whose text is the department's full name; -1 when none is.
+    ''' </summary>
+    Public Function GetComboSelectionIndex(ByVal myCombo As Object, ByVal strFullName As String) As Integer
+        For i As Integer = 0 To CInt(myCombo.Items.Count) - 1
+            If String.Equals(CStr(myCombo.Items(i).ToString), strFullName, StringComparison.OrdinalIgnoreCase) Then Return i
+        Next
+        Return -1
+    End Function
+
+    ''' <summary>
+    ''' Whether the list holds a department with the same ID and name (FullName).
+    ''' </summary>
+    Public Function IsFullnameExisting(ByVal myList As Object, ByVal dep As clsDepartment) As Boolean
+        For Each depX As clsDepartment In myList.Items
+            If depX.FullName.Equals(dep.FullName, StringComparison.OrdinalIgnoreCase) Then Return True
+        Next
+        Return False
+    End Function
+
+    Public Function IsListIDExisting(ByVal myList As Object, ByVal dep As clsDepartment) As Boolean
+        For Each depX As clsDepartment In myList.Items
+            If depX.ListID = dep.ListID Then Return True
+        Next
+        Return False
+    End Function
+
+    Public Function IsNameExisting(ByVal myList As Object, ByVal dep As clsDepartment) As Boolean
+        For Each depX As clsDepartment In myList.Items
+            If depX.Name.Equals(dep.Name, StringComparison.OrdinalIgnoreCase) Then Return True
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Puts dep in place of the list's department with the same FullName.
+    ''' </summary>
+    Public Sub ReplaceInList(ByVal myList As Object, ByVal dep As clsDepartment)
+        For i As Integer = 0 To CInt(myList.Items.Count) - 1
+            If CType(myList.Items(i), clsDepartment).FullName.Equals(dep.FullName, StringComparison.OrdinalIgnoreCase) Then
+                myList.Items(i) = dep
+                Exit Sub
+            End If
+        Next
+    End Sub
+
     Public Function GetDefaultNumberPlan() As clsDialNumberPlan
         ' This local hides the field of the same name, so each call returns a new plan and the
         ' field is never touched. If reading a setting throws, the result is Nothing rather than a

@@ -61,6 +61,8 @@ Public Class AllPhoneBooks
         Intern
         Queue
         Upgradeable
+        Parked
+        Other
     End Enum
 
 
@@ -1278,7 +1280,7 @@ Public Class AllPhoneBooks
                     Case enumDataSource.LotusNotesContacts, enumDataSource.Access, enumDataSource.BSServerCentral, _
                     enumDataSource.OutlookContacts, enumDataSource.LDAP, enumDataSource.SQL, enumDataSource.BSServerBMS, _
                          enumDataSource.DavidContacts, enumDataSource.Excel, enumDataSource.File, _
-                        enumDataSource.ODBC, enumDataSource.MSExchange, enumDataSource.OutlookAdressList
+                        enumDataSource.ODBC, enumDataSource.MSExchange, enumDataSource.OutlookAdressList, enumDataSource.Google
 
                         Select Case TempBook.DataSource
                             Case enumDataSource.File
@@ -1315,6 +1317,8 @@ Public Class AllPhoneBooks
                                 pathSub = appPathData & clsGeneral.ReplaceInvalidFileNameChars(clsGeneral.FilenameOnly(TempBook.ODBCName) & "_" & TempBook.ODBCTableName & "_" & ".csv")
                             Case enumDataSource.MSExchange
                                 pathSub = appPathData & clsGeneral.ReplaceInvalidFileNameChars(clsGeneral.FilenameOnly(TempBook.MSExchangeServer & "_" & TempBook.MSExchangeFolderName) & ".csv")
+                            Case enumDataSource.Google
+                                pathSub = appPathData & clsGeneral.ReplaceInvalidFileNameChars(clsGeneral.FilenameOnly(TempBook.GoogleUser) & ".csv")
                         End Select
 
                         Try
@@ -1852,7 +1856,7 @@ Public Class AllPhoneBooks
             Case enumDataSource.LotusNotesContacts, enumDataSource.Access, enumDataSource.BSServerCentral, _
                 enumDataSource.OutlookContacts, enumDataSource.LDAP, enumDataSource.SQL, enumDataSource.BSServerBMS, _
                 enumDataSource.DavidContacts, enumDataSource.Excel, enumDataSource.File, _
-               enumDataSource.ODBC, enumDataSource.MSExchange, enumDataSource.OutlookAdressList
+               enumDataSource.ODBC, enumDataSource.MSExchange, enumDataSource.OutlookAdressList, enumDataSource.Google
             Case Else
                 Exit Function
         End Select
@@ -1905,6 +1909,8 @@ Public Class AllPhoneBooks
                 strTemp = appPathData & clsGeneral.ReplaceInvalidFileNameChars(clsGeneral.FilenameOnly(strucPhonebook.ODBCName) & "_" & strucPhonebook.ODBCTableName & "_" & ".csv")
             Case enumDataSource.MSExchange
                 strTemp = appPathData & clsGeneral.ReplaceInvalidFileNameChars(clsGeneral.FilenameOnly(strucPhonebook.MSExchangeServer & "_" & strucPhonebook.MSExchangeFolderName) & ".csv")
+            Case enumDataSource.Google
+                strTemp = appPathData & clsGeneral.ReplaceInvalidFileNameChars(clsGeneral.FilenameOnly(strucPhonebook.GoogleUser) & ".csv")
 
         End Select
 

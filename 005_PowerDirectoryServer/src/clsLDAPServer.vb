@@ -802,9 +802,9 @@ Public Class clsLDAPServer
                                 matchType = newItem.Type
                                 Select Case matchType
                                     Case Is = "128"
-                                        compareType = enumCompareType.WILDCARD_END
-                                    Case Is = "130"
                                         compareType = enumCompareType.WILDCARD_BEGIN
+                                    Case Is = "130"
+                                        compareType = enumCompareType.WILDCARD_END
                                     Case Is = "129"
                                         compareType = enumCompareType.WILDCARD_BOTH
                                 End Select

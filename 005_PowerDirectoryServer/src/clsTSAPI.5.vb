@@ -1,6 +1,5 @@
 Option Explicit On 
 
-#If TSAPI = 1 Then
 Imports System.Runtime.InteropServices
 Imports System.Threading
 Imports System.Data.SqlClient
@@ -11,104 +10,15 @@ Imports System.Collections.ObjectModel
 Imports System.Web.Mail
 Partial Public Class clsTSAPI
 
-
-    Public colTAPILines As New Collection
-    Public ServerType As String = "TSAPI"
-    Private WithEvents mytimerTAPIPollForwardStatus As New MyTimer
-    Private arrTAPIEvent As New ArrayList
-    Private strPrimeBuffer As String = New String(Chr(0), 3000)
-    Private strPrimeBufferPrivate As String = New String(Chr(32), 1000)
-    Public MyIPAddress As String = ""
-    Private WithEvents testtimer As New MyTimer
-    Private WithEvents startallmonitors_timer As New MyTimer
-    Private WithEvents MonitorLightClear_timer As New MyTimer
-    Private WithEvents timerReadBuffer As New System.Timers.Timer
-    Private WithEvents timerReadBuffer_watchdog As New MyTimer
-    Public thread_ReadBuffer As New System.Threading.Thread(AddressOf ReadBuffer)
-    Public SystemPBX As String = "BP"
-    Public TSAPIStartTime As String = ""
-    Public colMonXTable As New Collection
-    Public colInvokeIDTable As New Collection
-    Public WithEvents mytimerMonitorRetrial As New MyTimer
-    Public colMonRetrialTable As New Collection
-    Public colUMTextReqTable As New Collection
-    Public arrListPhonebook As New ArrayList
-    Private WithEvents MDELicenseKeepAlive_Timer As New System.Timers.Timer
-    Public arrListJournal(200) As ArrayList
-    Public arrListJournals As New Collection
-    Private MonitorRetryPeriod As Integer = 30
-    Private MonitorRetrycounter As Integer = 1000
-    Private intBufferReadSleep As Integer = 300
-    Public getBufferFromDLL_isbusy As Boolean = False
-    Public getBufferFromDLL_count As Long = 0
-    Public getBufferFromDLL_countExit As Long = 0
-    Public getBufferAnalyse_count As Long = 0
-    Public getBufferUnsolicited_count As Long = 0
-    Public getBufferFromDLL_countExitConsecutive As Long = 0
-    Public getBufferFromDLL_check As Long = 0
-    Public threadDeflectCallID As Long = 0
-    Public ACDGroupInfo = New Object
-    Private WithEvents mytimer_SQLread As New MyTimer
-    Public waitInvokeIDOK As Boolean = False
-    Public waitInvokeID As Long = 0
-    Private dwACSHandle As Integer
-
-    ' #######################################################
-    ' CSTA CONSTANTS
-    ' #######################################################
-
-    ' General definitions
-
-    Public Const MAKECALLCONFEVENT = 24
-    Public Const FORWARDINGUPDATES = 70
-    Public Const MESSAGEWAITING = 71
-    Public Const FORWARDINGCONFEVENT = 32
-    Public Const AGENTSTATECONFEVENT = 34
-    Public Const DONOTDISTURBCONFEVENT = 30
-    Public Const CLEARCONNECTIONCONFEVENT = 10
-    Public Const ORIGINATEDEVENT = 63
-    Public Const HELDEVENT = 61
-    Public Const FAILEDEVENT = 60
-    Public Const NETWORKREACHEDEVENT = 62
-    Public Const LOGGEDOFFEVENT = 73
-    Public Const LOGGEDONEVENT = 72
-    Public Const NOTREADYEVENT = 74
-    Public Const READYEVENT = 75
-    Public Const WORKNOTREADYEVENT = 76
-    Public Const WORKREADYEVENT = 77
-
-    ' private constants
-    Public Const P_LIC_GET_REQ As Integer = 13
-    Public Const P_LIC_KA_REQ As Integer = 15
-    Public Const P_LIC_REL_REQ As Integer = 17
-
-    'Phonestate types
-    Public PHONE_STATEX(300, 2, 5) As Integer
-    Public Const ID As Short = 0
-
-    'Dimstatic setting variables needed to control the phones
-    Public InvokeID As Integer
     Public Structure Call_ID_struct
         Dim Call_ID As Integer
         Dim ring_device As String
         Dim Call_ID_type As Short
     End Structure
-
-    Public AppName As String = "                     "
-    Public version As String = "                     "
-
-    ''' <summary>
-    ''' Upper bounds are inclusive in VB, so ACSerror has 256 entries and ACSreturn has 16.
-    ''' </summary>
-    Public ACSerror(255) As String
-    Public ACSreturn(15) As String
-    Private Universalerror(255) As String
-    Public Delegate Sub ObjectArrayEventEventHandler()
     Public Structure TSAPIError
         Dim UniversialFailure As Long
         Dim PrivateDataError As Long
     End Structure
-    Public Delegate Sub ReceivedDataEventHandler(ByVal strData As String)
     Public Structure strucTextInfo
         Dim strText As String
         Dim intType As Integer
@@ -177,12 +87,6 @@ Partial Public Class clsTSAPI
         Dim intBLBuildNumber As Integer
     End Structure
 
-    'BASIC VARIABLES
-    Private InvokeIDType As Integer = 1
-    Private Streamtype As Integer = 1
-    Private level As Integer = 0
-    Public primeventbuf As String = "                     "
-    Public primereceiveprivate As String = "                     "
 
     Public Sub New()
         MyBase.New()
@@ -476,4 +380,3 @@ Partial Public Class clsTSAPI
         End Try
     End Sub
 End Class
-#End If

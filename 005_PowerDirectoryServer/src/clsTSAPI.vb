@@ -3,64 +3,60 @@ Imports System.Timers 'vbcodeadded 30-4-09
 Imports System.Web.HttpUtility
 Imports Microsoft.Exchange.WebServices.Data
 Partial Public Class clsTSAPI
-    ''' <summary>
-    ''' Collections and arrays declared here without New stay Nothing until assigned elsewhere, so
-    ''' touching them before setup throws NullReferenceException.
-    ''' </summary>
-    Public colTAPILines As Collection
+    Public colTAPILines As New Collection
 
-    Public ServerType As String
+    Public ServerType As String = "TSAPI"
     Public Const HOLD_SPECIAL As Integer = &H1000000
 
     ''' <summary>
     ''' Assigning a new object to a WithEvents field unhooks the Handles methods from the old timer
     ''' and hooks them to the new one. Keep reassignments of these fields deliberate.
     ''' </summary>
-    Dim WithEvents mytimerTAPIPollForwardStatus As MyTimer 'vbcodeadded 5-3-09
+    Dim WithEvents mytimerTAPIPollForwardStatus As New MyTimer 'vbcodeadded 5-3-09
     Dim threadTAPIPollForwardStatus As System.Threading.Thread  'vbcodeadded 16-1-09, 4-3-09
-    Dim arrTAPIEvent As ArrayList 'vbcodeadded 30-12-08
+    Dim arrTAPIEvent As New ArrayList 'vbcodeadded 30-12-08
     Dim threadTAPIDataReceived As System.Threading.Thread  'vbcodeadded 16-1-09
 
 
-    Dim strPrimeBuffer As String 'vbcodeadded 30-12-08
-    Dim strPrimeBufferPrivate As String 'vbcodeadded 30-12-08
+    Dim strPrimeBuffer As String = New String(Chr(0), 3000) 'vbcodeadded 30-12-08
+    Dim strPrimeBufferPrivate As String = New String(Chr(32), 1000) 'vbcodeadded 30-12-08
     'vbcodeadded 23-2-09 begin
     Dim strPrimeBufferCompare As String
     Dim strPrimeBufferPrivateCompare As String
-    Public MyIPAddress As String 'vbcodeadded 16-3-09
+    Public MyIPAddress As String = "" 'vbcodeadded 16-3-09
     'vbcodeadded 23-2-09 end
-    Dim WithEvents testtimer As MyTimer
-    Dim WithEvents startallmonitors_timer As MyTimer
-    Dim WithEvents MonitorLightClear_timer As MyTimer
+    Dim WithEvents testtimer As New MyTimer
+    Dim WithEvents startallmonitors_timer As New MyTimer
+    Dim WithEvents MonitorLightClear_timer As New MyTimer
 
     'add timerReadBuffer 27-3-2013
-    Dim WithEvents timerReadBuffer As System.Timers.Timer
-    Dim WithEvents timerReadBuffer_watchdog As MyTimer
+    Dim WithEvents timerReadBuffer As New System.Timers.Timer
+    Dim WithEvents timerReadBuffer_watchdog As New MyTimer
 
-    Public thread_ReadBuffer As Threading.Thread
+    Public thread_ReadBuffer As New System.Threading.Thread(AddressOf ReadBuffer)
     Dim prev As Integer
     Dim strCommandLast As String
 
-    Public SystemPBX As String 'vbcodeadded 2-8-10
-    Public TSAPIStartTime As String 'vbcodeadded 0106-11
+    Public SystemPBX As String = "BP" 'vbcodeadded 2-8-10
+    Public TSAPIStartTime As String = "" 'vbcodeadded 0106-11
 
     'vbcodeadded 21-3-09 begin
-    Public colMonXTable As Collection
-    Public colInvokeIDTable As Collection
+    Public colMonXTable As New Collection
+    Public colInvokeIDTable As New Collection
     'vbcodeadded 5-3-09 begin
-    Public WithEvents mytimerMonitorRetrial As MyTimer
+    Public WithEvents mytimerMonitorRetrial As New MyTimer
     'vbcodeadded 2-8-10 begin
-    Public colMonRetrialTable As Microsoft.VisualBasic.Collection
-    Public colUMTextReqTable As Microsoft.VisualBasic.Collection 'vbcodeadded 2-8-10
+    Public colMonRetrialTable As New Microsoft.VisualBasic.Collection
+    Public colUMTextReqTable As New Microsoft.VisualBasic.Collection 'vbcodeadded 2-8-10
 
-    Public arrListPhonebook As ArrayList 'vbcodeadded 12-3-2013
+    Public arrListPhonebook As New ArrayList 'vbcodeadded 12-3-2013
 
     Public BPLicense As structBPLicense
     Public BPVersion As structBPVersion
     ''' <summary>
     ''' System.Timers.Timer as well, so Elapsed handlers for it also run off the calling thread.
     ''' </summary>
-    Dim WithEvents MDELicenseKeepAlive_Timer As System.Timers.Timer 'vbcodeadded 27-10-2013, removed 21-6-2017
+    Dim WithEvents MDELicenseKeepAlive_Timer As New System.Timers.Timer 'vbcodeadded 27-10-2013, removed 21-6-2017
     ''' <summary>
     ''' RaiseEvent with no subscribers does nothing, so raising this before any handler is attached
     ''' is harmless.
@@ -68,15 +64,15 @@ Partial Public Class clsTSAPI
     Public Event ObjectArrayEvent(ByVal ObjectCollection As Microsoft.VisualBasic.Collection)
     Dim m_Client As Object 'vbcodeadded 22-12-2014
 
-    Public arrListJournal() As ArrayList  'added 18-10-2017
+    Public arrListJournal(200) As ArrayList  'added 18-10-2017
 
     ''vbcodeadded 16-1-09 begin
-    Public arrListJournals As Microsoft.VisualBasic.Collection
+    Public arrListJournals As New Microsoft.VisualBasic.Collection
 
-    Dim MonitorRetryPeriod As Integer
-    Dim MonitorRetrycounter As Integer
+    Dim MonitorRetryPeriod As Integer = 30
+    Dim MonitorRetrycounter As Integer = 1000
 
-    Private intBufferReadSleep As Integer
+    Private intBufferReadSleep As Integer = 300
 
     Public getBufferFromDLL_isbusy As Boolean
     'vbcodeadded 4-2-10
@@ -91,10 +87,10 @@ Partial Public Class clsTSAPI
 
     'vbcodeadded 16-1-09 begin
     Public threadDeflectCallID As Long
-    Public ACDGroupInfo As Object  'vbcodeadded 25-11-2014
+    Public ACDGroupInfo As Object = New Object  'vbcodeadded 25-11-2014
 
 
-    Dim WithEvents mytimer_SQLread As MyTimer
+    Dim WithEvents mytimer_SQLread As New MyTimer
 
 
     Dim strPrimeBufferLast As String
@@ -294,10 +290,7 @@ Partial Public Class clsTSAPI
 
     'change monitor  25-8-09
     Public monitorlight As Short
-    ''' <summary>
-    ''' No bounds are given, so it is Nothing until ReDim sizes all three dimensions.
-    ''' </summary>
-    Public PHONE_STATEX(,,) As Integer  'vbcodeadded 3-4-09
+    Public PHONE_STATEX(300, 2, 5) As Integer  'vbcodeadded 3-4-09
 
     Public line_no As Short
 
@@ -355,19 +348,19 @@ Partial Public Class clsTSAPI
     Public InvokeID As Integer  'vbcodeadded 23-10-07
 
     'moved from class_tapi
-    Public AppName As String
-    Public version As String
+    Public AppName As String = "                     "
+    Public version As String = "                     "
     Public sendQSize As Short
     Public sendExtraBufs As Short
     Public recvQsize As Short
     Public recvExtraBufs As Short
 
     ''' <summary>
-    ''' Unsized arrays that stay Nothing until they are assigned or ReDim'd.
+    ''' Upper bounds are inclusive in VB, so ACSerror has 256 entries and ACSreturn has 16.
     ''' </summary>
-    Public ACSerror() As String
-    Public ACSreturn() As String
-    Private Universalerror() As String
+    Public ACSerror(255) As String
+    Public ACSreturn(15) As String
+    Private Universalerror(255) As String
 
     'vbcodeadded 30-12-08
     Public eventbuf As String
@@ -376,12 +369,12 @@ Partial Public Class clsTSAPI
     Public pointer1 As Integer  'vbcodeadded 30-12-08
 
     'vbcodeadded 30-12-08
-    Public primeventbuf As String
-    Public primereceiveprivate As String
+    Public primeventbuf As String = "                     "
+    Public primereceiveprivate As String = "                     "
 
     'vbcodeadded 30-12-08
-    Private InvokeIDType As Integer
-    Private Streamtype As Integer
+    Private InvokeIDType As Integer = 1
+    Private Streamtype As Integer = 1
     Private level As Integer
 
     'vbcodeadded 30-12-08

@@ -2323,7 +2323,7 @@ Public Class clsWebClient
 		Dim strBase As String = appPath
 		If String.IsNullOrEmpty(strBase) Then strBase = "."
 		strBase = IO.Path.GetFullPath(strBase.Replace("/", "\"))
-		If Not strBase.EndsWith("\") Then strBase &= "\"
+		If Not strBase.EndsWith(IO.Path.DirectorySeparatorChar) Then strBase &= IO.Path.DirectorySeparatorChar
 		Return IO.Path.GetFullPath(strPath).StartsWith(strBase, StringComparison.OrdinalIgnoreCase)
 	End Function
 

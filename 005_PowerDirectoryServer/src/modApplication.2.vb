@@ -92,9 +92,9 @@ Partial Public Module modApplication
                     End If
 
                     Select Case objResultCache
-                        Case modPPL.enumCacheResult.OK
+                        Case modPPL.enumCacheResult.FOUND
                             ' do nothing
-                        Case modPPL.enumCacheResult.NOK
+                        Case modPPL.enumCacheResult.NOT_FOUND
                             objContextInfo = Nothing
                         Case modPPL.enumCacheResult.UNKNOWN
                             contactList = modPPL.GetContactMain(strNumberLoop, "+" & SettingsBS.strCountryCode, SearchbyManual)

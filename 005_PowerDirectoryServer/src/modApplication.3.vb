@@ -94,6 +94,10 @@ Partial Public Module modApplication
         Catch
         End Try
         Try
+            Console.WriteLine(sendMessage & " " & logData.Type & " " & logData.Text)
+        Catch
+        End Try
+        Try
 
             If Not TraceUDPClient Is Nothing Then
 
@@ -397,19 +401,19 @@ Partial Public Module modApplication
 
             lastSavedData = clsGeneral.ObjectCopy(PhoneData)
             Select Case lastSavedData.Attribute
-                Case AllPhoneBooks.enumAttribute.telephoneNumber
+                Case AllPhoneBooks.enumAttribute.Business
                     'already handled
                 Case AllPhoneBooks.enumAttribute.mobile
                     If lastSavedData.LDAP_mobile.Length = 0 Then
                         lastSavedData.LDAP_mobile = lastSavedData.Number
                         lastSavedData.Number = ""
                     End If
-                Case AllPhoneBooks.enumAttribute.homephone
+                Case AllPhoneBooks.enumAttribute.Home
                     If lastSavedData.LDAP_homephone.Length = 0 Then
                         lastSavedData.LDAP_homephone = lastSavedData.Number
                         lastSavedData.Number = ""
                     End If
-                Case AllPhoneBooks.enumAttribute.facsimileTelephoneNumber
+                Case AllPhoneBooks.enumAttribute.Fax
                     If lastSavedData.LDAP_facsimileTelephoneNumber.Length = 0 Then
                         lastSavedData.LDAP_facsimileTelephoneNumber = lastSavedData.Number
                         lastSavedData.Number = ""
@@ -438,7 +442,7 @@ Partial Public Module modApplication
                     If CurrentData.Name = lastSavedData.Name AndAlso CurrentData.Address = lastSavedData.Address AndAlso
                         CurrentData.Email = lastSavedData.Email Then
                         Select Case CurrentData.Attribute
-                            Case AllPhoneBooks.enumAttribute.telephoneNumber
+                            Case AllPhoneBooks.enumAttribute.Business
                                 If lastSavedData.Number.Length = 0 Then
                                     lastSavedData.Number = CurrentData.Number
                                     bResult = True
@@ -450,13 +454,13 @@ Partial Public Module modApplication
                                     bResult = True
                                 End If
 
-                            Case AllPhoneBooks.enumAttribute.homephone
+                            Case AllPhoneBooks.enumAttribute.Home
                                 If lastSavedData.LDAP_homephone.Length = 0 Then
                                     lastSavedData.LDAP_homephone = CurrentData.Number
                                     bResult = True
                                 End If
 
-                            Case AllPhoneBooks.enumAttribute.facsimileTelephoneNumber
+                            Case AllPhoneBooks.enumAttribute.Fax
                                 If lastSavedData.LDAP_facsimileTelephoneNumber.Length = 0 Then
                                     lastSavedData.LDAP_facsimileTelephoneNumber = CurrentData.Number
                                     bResult = True

@@ -908,6 +908,11 @@ Partial Public Module modApplication
         WILDCARD_BOTH = 3
         WILDCARD_BEGIN_ALLWORDS = 4
         WEBSEARCH_ONLY = 99
+        ' The names FindNumber uses for the same values:
+        WILDCARD_OFF = EXACT
+        WILDCARD_LEFT = WILDCARD_END
+        WILDCARD_RIGHT = WILDCARD_BEGIN
+        WILDCARD_BOTH_SPLITTED = WILDCARD_BEGIN_ALLWORDS
     End Enum
 
 

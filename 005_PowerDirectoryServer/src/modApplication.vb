@@ -522,6 +522,9 @@ Partial Public Module modApplication
         End Try
 
 
+        ' UDP 2631: server lookup (LOOKUPPDSERVER), trace and RELOADBOOKS requests.
+        UDPReplyThread.Start()
+
         ' This is the only SIP startup step. oSIPProxy is used by log_add_dump and MainEnd, which
         ' tolerate it failing.
         If SettingsBS.boolSIPServer = True Then SIPUDPInitiate()
@@ -605,6 +608,7 @@ Partial Public Module modApplication
             ' do nothing
         End Try
 
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub(sender, e) MainEnd()
         gStartupInProgress = False
     End Sub
 

@@ -21,6 +21,8 @@ Module modPPL
     End Enum
 
     Public Sub LoadVBCode()
+        read_Cache("CacheOK.sys", arrCacheOK)
+        read_Cache("CacheNOK.sys", arrCacheNOK)
         Try
             If SettingsBS.ProxyUser.Length > 0 Then
                 gCredentialsProxy = New System.Net.NetworkCredential(SettingsBS.ProxyUser, SettingsBS.ProxyPassword)
@@ -418,8 +420,8 @@ Public Class clsGetContactAsnych
     Public Sub Start(ByVal args() As Object)
         Try
             Myargs = args
-            threadGetContact.Start()
             threadFinished = False
+            threadGetContact.Start()
             Dim starttime As Double = Microsoft.VisualBasic.DateAndTime.Timer
             Dim isTimeout As Boolean
             Do Until threadFinished = True
