@@ -2,9 +2,6 @@
 ' into each of their projects. It reads the local file that stands in for a mail or groupware store:
 ' comma separated text (UTF-8), the first line names the columns, a value may be quoted with ""
 ' doubled inside. A relative path is taken below the Data folder beside the running program.
-Imports System.Collections.Generic
-Imports System.IO
-Imports System.Text
 
 Friend Module ContactStore
 

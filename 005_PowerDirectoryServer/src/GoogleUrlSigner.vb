@@ -1,5 +1,3 @@
-Option Strict On
-
 Namespace SignUrl
     ''' <summary>
     ''' Signs a Google Maps web-service URL for a premier (client id) account: an HMAC-SHA1 of the

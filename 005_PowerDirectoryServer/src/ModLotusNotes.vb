@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' Connects the server to Lotus Notes and to David (COM servers reached by late binding through
 ''' their ProgIds), and builds the connection strings of the Excel, Access and ODBC books and of

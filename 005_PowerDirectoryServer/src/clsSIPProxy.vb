@@ -1,6 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
-
 ''' <summary>
 ''' SIP proxy between the phones and the SIP registrar of the telephone system. The phones send
 ''' their requests to this server's registrar address (strIPMyselfClient:strPortMyselfClient, ini

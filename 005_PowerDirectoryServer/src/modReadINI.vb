@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' Reads Data\PowerDirectory.ini, the file the configuration tool writes (write_ini): the
 ''' settings into SettingsBS, each "Phonebook=" block of [Phonebook] as a book into

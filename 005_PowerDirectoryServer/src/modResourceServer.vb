@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' The texts of the server (pages, field names, errors) from PD.rc beside the program, indexed
 ''' (language, id) with the language of SettingsBS.resvar. The file has the configuration tool's

@@ -4,8 +4,6 @@
 ' folder, plus ".csv" (http://host/Exchange/user/Contacts -> Data\Exchange\user\Contacts.csv).
 ' The columns are the WebDAV property names (urn:schemas:contacts:...). Only the members the
 ' server calls.
-Imports System.Collections.Generic
-Imports System.Runtime.InteropServices
 
 <ProgId("ADODB.Connection")>
 Public Class Connection

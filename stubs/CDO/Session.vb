@@ -2,9 +2,6 @@
 ' through. Only the members the server calls. Each address list is a contact file (see
 ' ContactStore.vb) in the folder Data\AddressLists beside the program, named as the file without
 ' its extension; the columns are the decimal property tags the caller asks Fields() for.
-Imports System.Collections.Generic
-Imports System.IO
-Imports System.Runtime.InteropServices
 
 <ProgId("MAPI.Session")>
 Public Class Session

@@ -2,8 +2,6 @@
 ' address books through. Only the members the server calls. An archive is a contact file (see
 ' ContactStore.vb): GetArchive takes its path, GetSpecialArchive(n) the file DavidArchive<n>.csv;
 ' the columns are DisplayName, EMail, PhonePrivate, PhoneOffice and PhoneMobile.
-Imports System.Collections.Generic
-Imports System.Runtime.InteropServices
 
 <ProgId("DvObjApi.DavidAPI")>
 Public Class DavidAPI

@@ -2,9 +2,6 @@
 ' reads Notes address books through. Only the members the server calls. A database is a contact
 ' file (see ContactStore.vb) named by its file path; each line is one document, each column one
 ' item. Every view of a database shows all its documents in file order.
-Imports System.Collections.Generic
-Imports System.IO
-Imports System.Runtime.InteropServices
 
 <ProgId("Lotus.NotesSession")>
 Public Class NotesSession

@@ -3,8 +3,6 @@
 ' names a contact file (see ContactStore.vb), whose columns are DisplayName, CompanyName,
 ' EmailAddress1, Business.Street, Business.PostalCode, Business.City and the PhoneNumberKey names.
 ' Only the members the server calls.
-Imports System.Collections.Generic
-Imports System.Collections.ObjectModel
 
 Namespace Global.Microsoft.Exchange.WebServices.Data
 

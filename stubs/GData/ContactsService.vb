@@ -3,7 +3,6 @@
 ' contacts of user U are the contact file GoogleContacts\U.csv (see ContactStore.vb), with the
 ' columns Title, Email, PostalAddress and one column per phone kind, named by its rel ending
 ' (home, work, mobile ...). Only the members the server calls.
-Imports System.Collections.Generic
 
 Namespace Global.Google.GData.Client
 

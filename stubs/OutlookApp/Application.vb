@@ -2,9 +2,6 @@
 ' reads contact folders through. Outlook itself is not rebuilt: only the members the server calls.
 ' A folder's EntryID is the path of a contact file (see ContactStore.vb); its columns are the
 ' ContactItem property names below.
-Imports System.Collections.Generic
-Imports System.IO
-Imports System.Runtime.InteropServices
 
 <ProgId("Outlook.Application")>
 Public Class Application

@@ -1,5 +1,3 @@
-Imports System.ServiceProcess
-
 ''' <summary>
 ''' The configuration program's jobs, through its forms as its start joins them, then the rules
 ''' they rest on.

@@ -1,8 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
-Imports PowerDirectoryServer
-Imports Xunit
-
 ''' <summary>
 ''' The LDAP server: BER coding, the filter walk of a search request, and the operations through a
 ''' socket on 127.0.0.1, where the licence refuses bind (50) and search (no reply).
@@ -34,8 +29,8 @@ Public Class LDAPServerTests
         Return Node(164, Str(4, attr), Node(48, Str(part, value)))
     End Function
 
-    Private Shared Function SearchRequest(ByVal filter As BERelement) As Byte()
-        Return Node(48, New BERelement(2, 5), Node(99, Str(4, "ou=Staff"), New BERelement(10, 2), New BERelement(10, 0),
+    Private Shared Function SearchRequest(ByVal filter As BERelement, Optional ByVal base As String = "ou=Staff", Optional ByVal scope As Integer = 2) As Byte()
+        Return Node(48, New BERelement(2, 5), Node(99, Str(4, base), New BERelement(10, scope), New BERelement(10, 0),
                     New BERelement(2, 0), New BERelement(2, 0), New BERelement(1, 0), filter, Node(48))).GetEncodedPacket()
     End Function
 
@@ -135,54 +130,122 @@ Public Class LDAPServerTests
         Assert.Equal("0891234", info.LDAPTelephoneNumberValue)
     End Sub
 
-    Private Shared Function Receive(ByVal stream As NetworkStream) As BERelement
+    ''' <summary>
+    ''' Reads the replies up to the one whose operation has the tag lastOp; TCP may join or split
+    ''' the messages, so each is cut off by the length of its own encoding.
+    ''' </summary>
+    Private Shared Function Receive(ByVal stream As NetworkStream, ByVal lastOp As Integer) As List(Of BERelement)
+        Dim replies As New List(Of BERelement)
+        Dim data As New List(Of Byte)
         Dim buffer(4095) As Byte
-        Dim count As Integer = stream.Read(buffer, 0, buffer.Length)
-        Assert.True(count > 0)
-        Return BERelement.DecodePacket(buffer)
+        Do
+            Dim count As Integer = stream.Read(buffer, 0, buffer.Length)
+            Assert.True(count > 0)
+            data.AddRange(buffer.Take(count))
+            Do While data.Count > 0
+                Dim msg As BERelement
+                Try
+                    msg = BERelement.DecodePacket(data.ToArray)
+                Catch
+                    Exit Do
+                End Try
+                replies.Add(msg)
+                data.RemoveRange(0, msg.GetEncodedPacket().Length)
+            Loop
+        Loop Until replies.Count > 0 AndAlso replies.Last()(2).Type = lastOp
+        Return replies
     End Function
 
-    <Fact>
-    Public Sub Socket_BindRefusedSearchUnansweredAbandonAnswered()
+    ''' <summary>
+    ''' Starts the server as Main does (New clsLDAPServer on SettingsBS.dwLDAPServerPort, here a free
+    ''' port) and connects to it on 127.0.0.1.
+    ''' </summary>
+    Private Shared Function StartAndConnect() As TcpClient
         Dim probe As New TcpListener(IPAddress.Loopback, 0)
         probe.Start()
         SettingsBS.dwLDAPServerPort = CType(probe.LocalEndpoint, IPEndPoint).Port
         probe.Stop()
         Dim server As New clsLDAPServer
         CType(GetType(clsLDAPServer).GetField("mobjThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(server), Threading.Thread).IsBackground = True
-
-        Dim client As TcpClient = Nothing
         For attempt As Integer = 1 To 50
             Try
-                client = New TcpClient("127.0.0.1", SettingsBS.dwLDAPServerPort)
-                Exit For
+                Dim client As New TcpClient("127.0.0.1", SettingsBS.dwLDAPServerPort)
+                client.GetStream.ReadTimeout = 10000
+                Return client
             Catch
                 Threading.Thread.Sleep(100)
             End Try
         Next
-        Using client
-            Dim stream As NetworkStream = client.GetStream
-            stream.ReadTimeout = 10000
+        Return Nothing
+    End Function
 
-            Dim bind As Byte() = Node(48, New BERelement(2, 1), Node(96, New BERelement(2, 3), Str(4, "cn=admin"), Str(128, "secret"))).GetEncodedPacket()
-            stream.Write(bind, 0, bind.Length)
-            Dim reply As BERelement = Receive(stream)
+    Private Shared Sub Send(ByVal stream As NetworkStream, ByVal message As Byte())
+        stream.Write(message, 0, message.Length)
+    End Sub
+
+    Private Shared ReadOnly BindRequest As Byte() = Node(48, New BERelement(2, 1), Node(96, New BERelement(2, 3), Str(4, "cn=admin"), Str(128, "secret"))).GetEncodedPacket()
+
+    <Fact>
+    Public Sub Socket_BindRefusedSearchUnansweredAbandonAnswered()
+        Using client As TcpClient = StartAndConnect()
+            Dim stream As NetworkStream = client.GetStream
+            Send(stream, BindRequest)
+            Dim reply As BERelement = Receive(stream, 97)(0)
             Assert.Equal(1, reply(1).GetInteger())
-            Assert.Equal(97, reply(2).Type)
             Assert.Equal(50, reply(2)(1).GetInteger())
             Assert.StartsWith("Either IP-address is not allowed", reply(2)(3).GetString())
 
-            Dim search As Byte() = SearchRequest(Str(135, "objectClass"))
-            stream.Write(search, 0, search.Length)
+            Send(stream, SearchRequest(Str(135, "objectClass")))
             Threading.Thread.Sleep(500)
             Assert.False(stream.DataAvailable)
 
-            Dim abandon As Byte() = Node(48, New BERelement(2, 7), New BERelement(80, 5)).GetEncodedPacket()
-            stream.Write(abandon, 0, abandon.Length)
-            reply = Receive(stream)
+            Send(stream, Node(48, New BERelement(2, 7), New BERelement(80, 5)).GetEncodedPacket())
+            reply = Receive(stream, 98)(0)
             Assert.Equal(7, reply(1).GetInteger())
-            Assert.Equal(98, reply(2).Type)
         End Using
+    End Sub
+
+    ''' <summary>"name=value" of the n-th attribute of a SearchResultEntry message.</summary>
+    Private Shared Function Attr(ByVal entry As BERelement, ByVal n As Integer) As String
+        Return entry(2)(2)(n)(1).GetString() & "=" & entry(2)(2)(n)(2)(1).GetString()
+    End Function
+
+    <Fact>
+    Public Sub Socket_AdmittedAddressIsBoundAndSearched()
+        ' the licence's list of the addresses admitted today, set for this test only
+        LicenseRA.arrIPAccessedDaily.Add("127.0.0.1")
+        Try
+            Using client As TcpClient = StartAndConnect()
+                Dim stream As NetworkStream = client.GetStream
+                Send(stream, BindRequest)
+                Assert.Equal(0, Receive(stream, 97)(0)(2)(1).GetInteger())
+
+                ' subtree of the book Staff: an entry per record (SalesBook's Sam Smith not), then done
+                Send(stream, SearchRequest(Substr("cn", 130, "smith")))
+                Dim replies As List(Of BERelement) = Receive(stream, 101)
+                Assert.Equal({100, 100, 101}, replies.Select(Function(r) r(2).Type).ToArray())
+                Assert.Equal("CN=John Smith,OU=Staff", replies(0)(2)(1).GetString())
+                Assert.Equal({"CN=John Smith", "DN=CN=John Smith, OU=Staff", "telephoneNumber=+49 89 1234", "company=ACME",
+                              "mail=js@example.com", "postalAddress=1 Main Street, Springfield", "ou=Staff"},
+                             Enumerable.Range(1, 7).Select(Function(n) Attr(replies(0), n)).ToArray())
+                Assert.Equal("CN=Mary Smith,OU=Staff", replies(1)(2)(1).GetString())
+                Assert.Equal(0, replies(2)(2)(1).GetInteger())
+                Assert.Equal("ou=Staff", replies(2)(2)(2).GetString())
+
+                ' one level under the base: the books, then done with the base
+                Send(stream, SearchRequest(Str(135, "objectClass"), "dc=PowerDirectory", 1))
+                replies = Receive(stream, 101)
+                Assert.Equal({"ou=Staff", "ou=SalesBook", "dc=PowerDirectory"}, replies.Select(Function(r) r(2)(If(r(2).Type = 100, 1, 2)).GetString()).ToArray())
+                Assert.Equal("objectClass=phoneBook", Attr(replies(0), 1))
+
+                ' the base itself
+                Send(stream, SearchRequest(Str(135, "objectClass"), "dc=PowerDirectory", 0))
+                replies = Receive(stream, 101)
+                Assert.Equal({"dc=PowerDirectory", "objectClass=PowerDirectory"}, {replies(0)(2)(1).GetString(), Attr(replies(0), 1)})
+            End Using
+        Finally
+            LicenseRA.arrIPAccessedDaily.Remove("127.0.0.1")
+        End Try
     End Sub
 
 End Class

@@ -1,8 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
-Imports PowerDirectoryServer
-Imports Xunit
-
 ''' <summary>
 ''' The SIP proxy (clsSIPProxy) as SIPUDPInitiate starts it, between a phone and a registrar
 ''' played by the test on loopback ports.

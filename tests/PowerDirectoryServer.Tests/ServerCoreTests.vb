@@ -1,9 +1,3 @@
-Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
-Imports PowerDirectoryServer
-Imports Xunit
-
 ''' <summary>
 ''' The server core, beginning behind the licence gate: the start steps Main runs after it, the
 ''' UDP service, the phonebook load chain, export and lookup, then the rules

@@ -1,7 +1,3 @@
-Imports System.IO
-Imports PowerDirectoryServer
-Imports Xunit
-
 ''' <summary>
 ''' The phonebook sources, each loaded as the server loads a queued book: AddAllOutlookBooksAsynchStart
 ''' connects and starts OutlookAddressListBackGroundWorker, which fills the book. Outlook, CDO, Notes,

@@ -1,7 +1,3 @@
-Imports System.Reflection
-Imports PowerDirectoryServer
-Imports Xunit
-
 ''' <summary>
 ''' The TSAPI link (clsTSAPI, modApplication's monitor and retrial code) against the csta32.dll
 ''' stand-in (stubs/native/csta32.c), which plays the telephone system. Each test uses its own

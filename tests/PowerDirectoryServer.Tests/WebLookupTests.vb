@@ -1,6 +1,3 @@
-Imports PowerDirectoryServer
-Imports Xunit
-
 ''' <summary>
 ''' The internet reverse lookup of FindName (modPPL). The lookup code is downloaded and compiled at
 ''' run time, which can't be done here; the tests hand the lookup the assembly of its stand-in

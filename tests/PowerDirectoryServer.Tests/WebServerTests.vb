@@ -1,9 +1,3 @@
-Imports System.Reflection
-Imports System.Net
-Imports System.Net.Sockets
-Imports PowerDirectoryServer
-Imports Xunit
-
 ''' <summary>
 ''' The HTTP server (clsWebClient). The licence refuses every address (isIPallowed), so the tests
 ''' call the request execution that follows that check, the way ProcessRequest calls it.
@@ -161,8 +155,11 @@ Public Class WebServerTests
         Assert.Equal("http://maps.google.com/x?a=1", SignUrl.GoogleUrlSigner.Sign("http://maps.google.com/x?a=1", ""))
     End Sub
 
-    <Fact>
-    Public Sub Socket_RequestIsRefusedWith403()
+    ''' <summary>
+    ''' Sends a GET through a socket on 127.0.0.1 to the accept loop of the web server and returns
+    ''' the whole reply.
+    ''' </summary>
+    Private Shared Function HttpGet(ByVal path As String) As String
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
         listener.Start()
         Dim session As New HTTPSession(listener)
@@ -171,11 +168,31 @@ Public Class WebServerTests
         t.Start()
         Using client As New TcpClient("127.0.0.1", CType(listener.LocalEndpoint, IPEndPoint).Port)
             client.ReceiveTimeout = 10000
-            Dim request As Byte() = Text.Encoding.ASCII.GetBytes("GET /Aastra/XML/Search.xml?SearchFor=Smith HTTP/1.1" & vbCrLf & "Host: 127.0.0.1" & vbCrLf & vbCrLf)
+            Dim request As Byte() = Text.Encoding.ASCII.GetBytes("GET " & path & " HTTP/1.1" & vbCrLf & "Host: 127.0.0.1" & vbCrLf & vbCrLf)
             client.GetStream.Write(request, 0, request.Length)
-            Dim reply As String = New IO.StreamReader(client.GetStream).ReadToEnd
-            Assert.StartsWith("HTTP/1.1 403 Forbidden", reply)
+            Return New IO.StreamReader(client.GetStream).ReadToEnd
         End Using
+    End Function
+
+    <Fact>
+    Public Sub Socket_RequestIsRefusedWith403()
+        Assert.StartsWith("HTTP/1.1 403 Forbidden", HttpGet("/Aastra/XML/Search.xml?SearchFor=Smith"))
+    End Sub
+
+    <Fact>
+    Public Sub Socket_AdmittedAddressGetsTheSearchResult()
+        ' the licence's list of the addresses admitted today, set for this test only
+        LicenseRA.arrIPAccessedDaily.Add("127.0.0.1")
+        Try
+            Dim reply As String = HttpGet("/Cisco/XML/Search.xml?SearchFor=Mary%20Smith")
+            Dim body As String = reply.Substring(reply.IndexOf(vbCrLf & vbCrLf) + 4)
+            Assert.StartsWith("HTTP/1.0 200 OK" & vbCrLf, reply)
+            Assert.Contains("Content-Type: text/xml", reply)
+            Assert.Contains("Content-Length: " & Text.Encoding.UTF8.GetByteCount(body) & vbCrLf, reply)
+            Assert.Contains("<MenuItem><Name>Mary Smith  +49 89 1235</Name>", body)
+        Finally
+            LicenseRA.arrIPAccessedDaily.Remove("127.0.0.1")
+        End Try
     End Sub
 
 End Class

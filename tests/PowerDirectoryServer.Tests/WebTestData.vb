@@ -1,5 +1,3 @@
-Imports PowerDirectoryServer
-
 ''' <summary>
 ''' The loaded books the HTTP and LDAP tests answer from: "Staff" (no department) and "SalesBook"
 ''' (department Sales, ListID 1, of the shipped ini).
