@@ -274,6 +274,24 @@ Partial Public Class PropertiesForm
 		End Try
 	End Sub
 	
+	''' <summary>
+	''' A proxy address the user has typed asks for its login (LoginFormProxy); the [Internet] keys
+	''' keep it, and the downloads pass it to the proxy.
+	''' </summary>
+	Private Sub phonebook_txtProxy_Validated(sender As Object, e As EventArgs) Handles phonebook_txtProxy.Validated
+		If Not phonebook_txtProxy.Modified OrElse phonebook_txtProxy.Text.Trim.Length = 0 Then Exit Sub
+		phonebook_txtProxy.Modified = False
+		Try
+			Dim frmLogin As New LoginFormProxy
+			LoginProxyWindow = frmLogin
+			frmLogin.Text = phonebook_lblProxy.Text.Replace(":", "") & " " & phonebook_txtProxy.Text.Trim
+			frmLogin.UsernameTextBox.Text = SettingsBS.ProxyUser
+			frmLogin.ShowDialog(Me)
+			frmLogin.Dispose()
+		Catch
+		End Try
+	End Sub
+
 	Private Sub phonebook_cmdListCountries_Click(sender As System.Object, e As System.EventArgs) Handles phonebook_cmdListCountries.Click
 		SetDefaultWebProxy(phonebook_txtProxy.Text.Trim)
 		gAssembly = Nothing

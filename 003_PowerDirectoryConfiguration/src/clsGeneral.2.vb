@@ -1,5 +1,3 @@
-Imports System.Net.NetworkInformation
-
 ''' <summary>
 ''' The configuration program's own part of clsGeneral (forms, screen, licence page).
 ''' </summary>

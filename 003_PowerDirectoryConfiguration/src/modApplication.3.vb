@@ -1,5 +1,3 @@
-Imports System.IO
-
 Partial Public Module modApplication
 
     Public Delegate Sub MainApplication_Delegate()
@@ -12,47 +10,11 @@ Partial Public Module modApplication
             Return SettingsBS.servernamevar
         End Get
     End Property
-    Public Delegate Sub Column_was_clickedEventHandler()
 
     ''' <summary>
     ''' [Add-In] UserDevice as read_ini_BS splits it: one clsUserDevice per "user,device".
     ''' </summary>
     Public gArrUserDevice As New ArrayList
-
-    Public Class clsUserDevice
-        Public User As String = ""
-        Public Device As String = ""
-    End Class
-
-    Public Class clsAreaCode
-        Public AreaCode As String = ""
-        Public Name As String = ""
-    End Class
-
-    Public Class clsNumberPlan
-        Public Name As String = ""
-        Public TopLevelDomain As String = ""
-        Public CountryCode As String = ""
-        Public PredigitsNational As String = ""
-    End Class
-
-    ' The Win32 list-view item and the sound buffer of the unused declarations.
-    Private Structure LVITEM
-        Public mask As Integer
-        Public iItem As Integer
-        Public iSubItem As Integer
-        Public state As Integer
-        Public stateMask As Integer
-        Public pszText As String
-        Public cchTextMax As Integer
-        Public iImage As Integer
-        Public lParam As Integer
-        Public iIndent As Integer
-    End Structure
-
-    Public Structure buf
-        Public sbuf() As Short
-    End Structure
 
     ''' <summary>
     ''' Saved value = combo index - 1 (NONE..TSAPI, as the add-in reads DialMethod). The other names
@@ -136,19 +98,6 @@ Partial Public Module modApplication
         Dim arrLang() As String = {"en", "de", "fr", "sv", "es", "it", "hu", "sl"}
         If SettingsBS.resvar >= 0 And SettingsBS.resvar <= 7 Then Return arrLang(SettingsBS.resvar)
         Return "en"
-    End Function
-
-    ''' <summary>
-    ''' Cuts the line access code off an external number (or any number when Forced).
-    ''' </summary>
-    Public Function prepare_cutaccesscode(ByVal strNumber As String, Optional ByVal Forced As Boolean = False) As String
-        prepare_cutaccesscode = strNumber
-        Try
-            If Len(SettingsBS.strLineAccess) < Len(strNumber) And Len(strNumber) > SettingsBS.intMaxDigitInternalNumber Or Forced = True Then
-                If Left(strNumber, Len(SettingsBS.strLineAccess)) = SettingsBS.strLineAccess Then prepare_cutaccesscode = Mid(strNumber, Len(SettingsBS.strLineAccess) + 1)
-            End If
-        Catch
-        End Try
     End Function
 
     ''' <summary>

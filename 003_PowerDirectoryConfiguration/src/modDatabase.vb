@@ -1,8 +1,3 @@
-Imports System.Data.Common
-Imports System.Data.Odbc
-Imports System.Data.OleDb
-Imports System.Data.SqlClient
-
 ''' <summary>
 ''' Lists for the phonebook page's database sources: servers, databases, tables (sheets) and the
 ''' columns of a table, each as an ArrayList of names; empty when the source cannot be reached.
@@ -10,7 +5,7 @@ Imports System.Data.SqlClient
 Public Module modDatabase
 
     Private Function SQLConnectionString(ByVal strServer As String, ByVal strDatabase As String, ByVal strUser As String, ByVal strPW As String) As String
-        Dim builder As New SqlConnectionStringBuilder
+        Dim builder As New SqlClient.SqlConnectionStringBuilder
         builder.DataSource = strServer
         If strDatabase.Length > 0 Then builder.InitialCatalog = strDatabase
         If strUser.Length > 0 Then
@@ -28,7 +23,18 @@ Public Module modDatabase
         Dim arr As New ArrayList
         Try
             conn.Open()
-            Dim tbl As DataTable = If(restrictions Is Nothing, conn.GetSchema(strCollection), conn.GetSchema(strCollection, restrictions))
+            Dim tbl As DataTable
+            Try
+                tbl = If(restrictions Is Nothing, conn.GetSchema(strCollection), conn.GetSchema(strCollection, restrictions))
+            Catch ex As Exception When TypeOf conn Is OdbcConnection
+                ' Mono's ODBC has no schema collections (it throws): the tables come from the SQL standard's
+                ' catalog view, which the usual ODBC servers (PostgreSQL, MySQL, SQL Server) offer.
+                tbl = New DataTable
+                Using cmd As DbCommand = conn.CreateCommand
+                    cmd.CommandText = "SELECT table_name AS TABLE_NAME FROM information_schema.tables WHERE table_schema NOT IN ('information_schema', 'pg_catalog', 'sys', 'mysql', 'performance_schema')"
+                    tbl.Load(cmd.ExecuteReader)
+                End Using
+            End Try
             For Each row As DataRow In tbl.Rows
                 If Not arr.Contains(CStr(row(strColumn))) Then arr.Add(CStr(row(strColumn)))
             Next
@@ -47,7 +53,8 @@ Public Module modDatabase
         Try
             conn.Open()
             Using cmd As DbCommand = conn.CreateCommand
-                cmd.CommandText = "SELECT * FROM [" & strTable & "]"
+                ' The same query the book's load runs (MainForm.4.vb), so the names match its columns.
+                cmd.CommandText = "SELECT * FROM " & strTable
                 Using reader As DbDataReader = cmd.ExecuteReader(CommandBehavior.SchemaOnly)
                     For i As Integer = 0 To reader.FieldCount - 1
                         arr.Add(reader.GetName(i))
@@ -75,15 +82,15 @@ Public Module modDatabase
     End Function
 
     Public Function SQLGetDatabaseList(ByVal strServer As String, ByVal strUser As String, ByVal strPW As String) As ArrayList
-        Return SchemaList(New SqlConnection(SQLConnectionString(strServer, "", strUser, strPW)), "Databases", "database_name")
+        Return SchemaList(New SqlClient.SqlConnection(SQLConnectionString(strServer, "", strUser, strPW)), "Databases", "database_name")
     End Function
 
     Public Function SQLGetTableList(ByVal strServer As String, ByVal strDatabase As String, ByVal strUser As String, ByVal strPW As String) As ArrayList
-        Return SchemaList(New SqlConnection(SQLConnectionString(strServer, strDatabase, strUser, strPW)), "Tables", "TABLE_NAME")
+        Return SchemaList(New SqlClient.SqlConnection(SQLConnectionString(strServer, strDatabase, strUser, strPW)), "Tables", "TABLE_NAME")
     End Function
 
     Public Function SQLGetFieldList(ByVal strServer As String, ByVal strDatabase As String, ByVal strTable As String, ByVal strUser As String, ByVal strPW As String) As ArrayList
-        Return FieldList(New SqlConnection(SQLConnectionString(strServer, strDatabase, strUser, strPW)), strTable)
+        Return FieldList(New SqlClient.SqlConnection(SQLConnectionString(strServer, strDatabase, strUser, strPW)), strTable)
     End Function
 
     ''' <summary>
@@ -120,12 +127,19 @@ Public Module modDatabase
         Return FieldList(New OdbcConnection(ODBCGetConnectionString(strDSN, strUser, strPW)), strTable)
     End Function
 
+    ''' <summary>
+    ''' The sheets without the "$" the provider names them with: the book's load adds it (MainForm.4.vb).
+    ''' </summary>
     Public Function ExcelGetSheetList(ByVal strFileName As String) As ArrayList
-        Return SchemaList(New OleDbConnection(ExcelGetConnectionString(strFileName)), "Tables", "TABLE_NAME")
+        Dim arr As New ArrayList
+        For Each strSheet As String In SchemaList(New OleDbConnection(ExcelGetConnectionString(strFileName)), "Tables", "TABLE_NAME")
+            arr.Add(strSheet.Trim("'"c).TrimEnd("$"c))
+        Next
+        Return arr
     End Function
 
     Public Function ExcelGetFieldList(ByVal strFileName As String, ByVal strSheet As String) As ArrayList
-        Return FieldList(New OleDbConnection(ExcelGetConnectionString(strFileName)), strSheet)
+        Return FieldList(New OleDbConnection(ExcelGetConnectionString(strFileName)), "[" & strSheet & "$]")
     End Function
 
     Public Function AccessGetTableList(ByVal strFileName As String) As ArrayList

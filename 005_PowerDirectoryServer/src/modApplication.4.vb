@@ -305,20 +305,6 @@ Partial Public Module modApplication
 
     End Function
 
-    Public Function prepare_cutaccesscode(ByVal strNumber As String, Optional ByVal Forced As Boolean = False) As String
-        'Zugangscode entfernen fuer spezielle Anwendungen....
-
-        prepare_cutaccesscode = strNumber
-
-        Try
-            If Len(SettingsBS.strLineAccess) < Len(strNumber) And Len(strNumber) > SettingsBS.intMaxDigitInternalNumber Or Forced = True Then
-                If Left(strNumber, Len(SettingsBS.strLineAccess)) = SettingsBS.strLineAccess Then prepare_cutaccesscode = Mid(strNumber, Len(SettingsBS.strLineAccess) + 1)
-            End If
-        Catch
-        End Try
-
-    End Function
-
     Public Function isIPallowedyyyyy(ByVal IPtoCheck As Net.IPAddress) As Boolean
 
         isIPallowedyyyyy = False

@@ -28,44 +28,6 @@ Partial Public Module modApplication
 #Region "Classes"
 
 
-    Public Class clsAreaCode
-        Public AreaCode As String = ""
-        Public Name As String = ""
-    End Class
-
-
-    Public Class clsNumberPlan
-        Public Name As String = ""
-        Public TopLevelDomain As String = ""
-        Public CountryCode As String = ""
-        Public PredigitsNational As String = ""
-    End Class
-
-    Public Class clsUserDevice
-        Public User As String = ""
-        Public Device As String = ""
-    End Class
-
-    Public Delegate Sub Column_was_clickedEventHandler()
-
-    Private Structure LVITEM
-        Public mask As Integer
-        Public iItem As Integer
-        Public iSubItem As Integer
-        Public state As Integer
-        Public stateMask As Integer
-        Public pszText As String
-        Public cchTextMax As Integer
-        Public iImage As Integer
-        Public lParam As Integer
-        Public iIndent As Integer
-    End Structure
-
-    Public Structure buf
-        Public sbuf() As Short
-    End Structure
-
-
 #End Region
 
 #Region "Timer Events"

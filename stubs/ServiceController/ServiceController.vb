@@ -4,10 +4,6 @@
 ' beside the running program: Start runs it (through mono where the program runs on Mono), Stop
 ' ends the process this controller started, and Refresh asks the server for its status with
 ' LOOKUPPDSERVER on 127.0.0.1, UDP 2631, as the server answers that request.
-Imports System.Diagnostics
-Imports System.Net
-Imports System.Net.Sockets
-Imports System.ServiceProcess
 
 Public Class ServiceController
     Public Property ServiceName As String = ""

@@ -234,4 +234,40 @@ Public Class ConfigurationTests
         Assert.False(Departments.arrDepartments(1).useNumberPlan)
     End Sub
 
+    <Fact>
+    Public Sub ServicePage_ANewProxyAsksItsLoginAndOkKeepsBoth()
+        ShowPage("SERVICE")
+        UIPost(Sub()
+                   With Window()
+                       .phonebook_txtProxy.Text = "127.0.0.1:3128"
+                       .phonebook_txtProxy.Modified = True
+                       GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(.phonebook_txtProxy, {EventArgs.Empty})
+                   End With
+               End Sub)
+        Assert.True(WaitUntil(Function() LoginProxyWindow IsNot Nothing AndAlso LoginProxyWindow.Visible))
+        UI(Sub()
+               With CType(LoginProxyWindow, LoginFormProxy)
+                   .UsernameTextBox.Text = "puser"
+                   .PasswordTextBox.Text = "ppass"
+                   .OK.PerformClick()
+               End With
+           End Sub)
+        Assert.True(WaitUntil(Function() Not LoginProxyWindow.Visible))
+        UI(Sub() Window.OK_Button.PerformClick())
+        Assert.Equal("http://127.0.0.1:3128/", CType(Net.WebRequest.DefaultWebProxy, Net.WebProxy).Address.ToString)
+        Dim saved As clsStructINISettings = SettingsBS
+        Try
+            UI(Sub()
+                   SettingsBS = New clsStructINISettings
+                   read_ini_BS("PowerDirectory.ini", False)
+               End Sub)
+            Assert.Equal("127.0.0.1:3128", SettingsBS.strProxyURL)
+            Assert.Equal("puser", SettingsBS.ProxyUser)
+            Assert.Equal("ppass", SettingsBS.ProxyPassword)
+        Finally
+            SettingsBS = saved
+            UI(Sub() Window.phonebook_txtProxy.Text = "")
+        End Try
+    End Sub
+
 End Class

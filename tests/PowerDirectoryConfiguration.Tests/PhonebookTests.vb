@@ -25,6 +25,7 @@ Public Class PhonebookTests
     End Function
 
     Friend Shared Sub RemoveAllBooks(ByVal w As PropertiesForm)
+        w.phonebook_TabControlMain.SelectedTab = w.phonebook_tabmaingeneral
         Do While w.Phonebook_lviewPhonebooks.Items.Count > 0
             w.Phonebook_lviewPhonebooks.Items(0).Selected = True
             w.RemovePhonebookToolStripMenuItem.PerformClick()
@@ -65,6 +66,48 @@ Public Class PhonebookTests
     End Sub
 
 
+    ''' <summary>
+    ''' ODBC (services.sh: PostgreSQL through the DSN PowerDirectoryTest): the DSN, table and field
+    ''' lists come from the source, and Read Data loads the book through MainForm's worker into the
+    ''' grid and the cache file the server reads.
+    ''' </summary>
+    <Fact>
+    Public Sub OdbcBook_ListsComeFromTheSourceAndReadDataLoadsThroughTheWorker()
+        ShowPage("PHONEBOOK")
+        Dim book As AllPhoneBooks.strucPhonebook = UI(Function()
+                                                          With Window()
+                                                              RemoveAllBooks(Window)
+                                                              AddBook(Window, "Crm", 8)
+                                                              .Phonebook_cboODBCName.DroppedDown = True
+                                                              .Phonebook_cboODBCName.DroppedDown = False
+                                                              Assert.Contains("PowerDirectoryTest", .Phonebook_cboODBCName.Items.Cast(Of String))
+                                                              .Phonebook_cboODBCName.Text = "PowerDirectoryTest"
+                                                              .Phonebook_txtODBCUser.Text = "pdtest"
+                                                              .Phonebook_txtODBCPW.Text = "pdtest"
+                                                              .Phonebook_cboODBCTableName.DroppedDown = True
+                                                              .Phonebook_cboODBCTableName.DroppedDown = False
+                                                              Assert.Contains("contacts", .Phonebook_cboODBCTableName.Items.Cast(Of String))
+                                                              .Phonebook_cboODBCTableName.Text = "contacts"
+                                                              .Phonebook_TabControl.SelectedTab = .FieldPage
+                                                              Assert.Equal(New Object() {"id", "firstname", "lastname", "company", "email", "office", "mobile", "street", "city"}, .Phonebook_cboFieldName1.Items.Cast(Of Object).ToArray)
+                                                              .Phonebook_cboFieldName1.Text = "firstname"
+                                                              .Phonebook_cboFieldName2.Text = "lastname"
+                                                              .Phonebook_cboFieldID.Text = "id"
+                                                              .Phonebook_lviewFieldPhone.Items.Clear()
+                                                              .Phonebook_lviewFieldPhone.Items.Add(New ListViewItem("office") With {.Tag = New AllPhoneBooks.clsFieldPhoneData With {.FieldName = "office", .Attribute = AllPhoneBooks.enumAttribute.Business}})
+                                                              .Phonebook_TabControl.SelectedTab = .DataPage
+                                                              .Phonebook_cmdReadData.PerformClick()
+                                                              Return CType(.Phonebook_lviewPhonebooks.Items(0).Tag, AllPhoneBooks.strucPhonebook)
+                                                          End With
+                                                      End Function)
+        Assert.True(WaitUntil(Function() GridRows(book).Count = 2, 30))
+        Assert.Contains(UI(Function() GridRows(book)), Function(r) r.Contains("Carl Miller") And r.Contains("00301234567"))
+        ' The cache as the server names and reads it: UTF-16, name,number,id,email,attribute,picture,server,address.
+        Dim cache As String = Path.Combine(Dir, "Data", "PowerDirectoryTest_contacts_.csv")
+        Assert.True(WaitUntil(Function() File.Exists(cache)))
+        Assert.Equal({"Carl Miller,00301234567,1B,,2,,,", "Dora Lee,3456,2B,,2,,,"}, File.ReadAllLines(cache, Encoding.Unicode))
+    End Sub
+
     <Fact>
     Public Sub FileBook_FieldsComeFromTheFileTheAddFormMapsAPhoneFieldAndReadDataFillsTheGrid()
         Start()
@@ -104,11 +147,142 @@ Public Class PhonebookTests
                    Dim book As AllPhoneBooks.strucPhonebook = CType(.Phonebook_lviewPhonebooks.Items(0).Tag, AllPhoneBooks.strucPhonebook)
                    Assert.Equal("Mobile||3,Phone||2", book.FieldPhone)
                    Dim rows As List(Of String) = GridRows(book)
-                   File.WriteAllText("/tmp/rows.txt", String.Join(vbLf, rows))
+                   Assert.Equal(4, rows.Count)
                    Assert.Contains(rows, Function(r) r.Contains("Anna Smith") And r.Contains("01701234567"))
                    Assert.Contains(rows, Function(r) r.Contains("Bob Jones") And r.Contains("2345") And r.Contains("bob@example.org"))
                End With
            End Sub)
     End Sub
+
+
+    ''' <summary>
+    ''' Call-Out tab: "Refresh now" with the server running saves the tab's settings, then asks the
+    ''' server over UDP to reload its books.
+    ''' </summary>
+    <Fact>
+    Public Sub CallOut_RefreshNowSavesThenSendsReloadBooks()
+        ShowPage("SERVICE")
+        Using server As New FakeServer
+            UI(Sub()
+                   sc.ServerEndPoint = server.EndPoint
+                   If TraceWindow.boolUDPDatareceived Then TraceWindow.cmdConnect.PerformClick()
+                   TraceWindow.intIPPort = server.EndPoint.Port
+               End Sub)
+            Assert.True(WaitUntil(Function() Window.Service_cmdStop.Enabled))
+            ShowPage("PHONEBOOK")
+            ' Refresh connects the trace and waits for the server's echo of TRACESTART.
+            Call New Thread(Sub()
+                                If server.WaitFor("TRACESTART") Then server.Send("TRACEDATA,t,UDP,TRACESTART requested by 127.0.0.1")
+                            End Sub) With {.IsBackground = True}.Start()
+            UI(Sub()
+                   With Window()
+                       .phonebook_TabControlMain.SelectedTab = .phonebook_tabmainadvanced
+                       .Phonebook_chkRefresh.Checked = True
+                       .Phonebook_cboRefresh.SelectedIndex = 3
+                       .Phonebook_chkIntWeb.Checked = True
+                       .Phonebook_chkBestMatch.Checked = True
+                       .Phonebook_cboBestMatch.SelectedIndex = 2
+                       .Phonebook_cmdRefresh.PerformClick()
+                   End With
+               End Sub)
+            Assert.True(server.WaitFor("RELOADBOOKS"))
+            Dim ini As String = File.ReadAllText(Path.Combine(Dir, "Data", "PowerDirectory.ini"), Encoding.Unicode)
+            Assert.Contains("AutoRefresh=yes", ini)
+            Assert.Contains("AutoRefreshPeriod=3", ini)
+            Assert.Contains("IntWebLookup=yes", ini)
+            Assert.Contains("LookupSubstringDigits=3", ini)
+            UI(Sub()
+                   TraceWindow.cmdConnect.PerformClick()
+                   sc.ServerEndPoint = New IPEndPoint(IPAddress.Loopback, 9)
+               End Sub)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Departments on the Call-Out tab: add with an own numbering plan, refuse a clash of ID or
+    ''' name, replace, remove; OK writes [Department] as the server's reader takes it.
+    ''' </summary>
+    <Fact>
+    Public Sub Departments_AddReplaceRefuseRemoveAndSave()
+        ShowPage("PHONEBOOK")
+        UI(Sub()
+               With Window()
+                   .phonebook_TabControlMain.SelectedTab = .phonebook_tabmainadvanced
+                   .NumberingPlan_lstDep.Items.Clear()
+                   Departments.InterimNumberPlan.strAreaCode = "40"
+                   For Each d As String() In {New String() {"5", "Sales", "1"}, New String() {"6", "Support", "0"}, New String() {"5", "Sales", "0"}}
+                       .Numberingplan_cboDepID.Text = d(0)
+                       .NumberingPlan_txtDep.Text = d(1)
+                       .NumberingPlan_chkDepUseNumberPlan.Checked = d(2) = "1"
+                       .NumberingPlan_cmdDepAdd.PerformClick()
+                   Next
+                   Assert.Equal(New Object() {"5  Sales", "6  Support"}, .NumberingPlan_lstDep.Items.Cast(Of Object).Select(Function(o) o.ToString).ToArray)
+                   Assert.False(CType(.NumberingPlan_lstDep.Items(0), clsDepartment).useNumberPlan)
+                   .Numberingplan_cboDepID.Text = "7"
+                   .NumberingPlan_txtDep.Text = "Lab"
+                   .NumberingPlan_chkDepUseNumberPlan.Checked = True
+                   .NumberingPlan_cmdDepAdd.PerformClick()
+                   .NumberingPlan_lstDep.SelectedIndex = 1
+                   .NumberingPlan_cmdDepRemove.PerformClick()
+                   .OK_Button.PerformClick()
+                   read_ini_BS("PowerDirectory.ini", False)
+               End With
+           End Sub)
+        Assert.Equal({"5  Sales", "7  Lab"}, Departments.arrDepartments.Select(Function(d) d.FullName))
+        Assert.True(Departments.arrDepartments(1).useNumberPlan)
+        Assert.Equal("40", Departments.arrDepartments(1).NumberPlan.strAreaCode)
+    End Sub
+
+
+    ''' <summary>
+    ''' A source without its own path in Read Data (Lotus Notes, here the stand-in in stubs/Domino
+    ''' reading a contact file) loads through MainForm's worker on Refresh, as the program reloads
+    ''' every book, and its cache is written.
+    ''' </summary>
+    <Fact>
+    Public Sub NotesBook_RefreshLoadsItThroughTheWorker()
+        Dim db As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "cfgnames.csv")
+        Directory.CreateDirectory(Path.GetDirectoryName(db))
+        File.WriteAllText(db, "FirstName,MiddleInitial,LastName,MailAddress,PhoneNumber,OfficePhoneNumber,CellPhoneNumber" & vbLf & "Frank,T,Ng,frank@example.org,030333,,0170444" & vbLf)
+        ShowPage("PHONEBOOK")
+        Dim book As AllPhoneBooks.strucPhonebook = UI(Function()
+                                                          With Window()
+                                                              RemoveAllBooks(Window)
+                                                              AddBook(Window, "Notes", 2)
+                                                              .Phonebook_txtLNFolderName.Text = db
+                                                              .Phonebook_txtLNServer.Text = "local"
+                                                              .Phonebook_txtLNUser.Text = "frank"
+                                                              .Phonebook_txtLNPW.Text = "pw"
+                                                              ' Saved and started again with this one book, then refreshed.
+                                                              .OK_Button.PerformClick()
+                                                              read_ini_BS("PowerDirectory.ini", False)
+                                                              Start_LoadAllPhonebooks()
+                                                              MainWindow.Tray_Refresh.PerformClick()
+                                                              Return Books.colPhonebooks.Cast(Of AllPhoneBooks.strucPhonebook).Single(Function(b) b.Name = "Notes")
+                                                          End With
+                                                      End Function)
+        Assert.True(WaitUntil(Function() GridRows(book).Count = 2, 30))
+        Assert.Contains(UI(Function() GridRows(book)), Function(r) r.Contains("Frank T Ng") And r.Contains("0170444"))
+        Assert.True(WaitUntil(Function() Directory.GetFiles(Path.Combine(Dir, "Data"), "LN_local_*.csv").Length = 1))
+    End Sub
+
+
+
+    ''' <summary>
+    ''' Rule of the field lists: a file without a record-name line offers "Column 1".."Column 99"
+    ''' (ReadBook takes the column by that number); a header line gives its trimmed names instead.
+    ''' </summary>
+    <Fact>
+    Public Sub Rules_FieldListsOfAFileWithAndWithoutRecordNames()
+        Start()
+        File.WriteAllText(Path.Combine(Dir, "Data", "plain.csv"), " Nr ; Who " & vbCrLf & "0309999;Eve Adams" & vbCrLf)
+        UI(Sub()
+               Dim fields As ArrayList = Books.FileGetFieldList("plain.csv", "", False)
+               Assert.Equal(99, fields.Count)
+               Assert.Equal("Column 2", fields(1))
+               Assert.Equal(New Object() {"Nr", "Who"}, Books.FileGetFieldList("plain.csv", "", True).ToArray)
+           End Sub)
+    End Sub
+
 
 End Class
