@@ -35,6 +35,8 @@ Public Class ConfigurationTests
                End With
            End Sub)
         Dim saved As clsStructINISettings = SettingsBS
+        ' Another test may have saved other departments into the same file: the ones shown come back.
+        Dim shown As String() = Departments.arrDepartments.Cast(Of clsDepartment).Select(Function(d) d.FullName).ToArray
         Try
             UI(Sub()
                    SettingsBS = New clsStructINISettings
@@ -50,7 +52,8 @@ Public Class ConfigurationTests
             Assert.Equal("alice,201||bob,202", SettingsBS.UserDevice)
             Assert.Equal("proxyuser", SettingsBS.ProxyUser)
             Assert.Equal("secret", SettingsBS.ProxyPassword)
-            Assert.Equal("7  Sales", Departments.arrDepartments.Single.FullName)
+            Assert.NotEmpty(shown)
+            Assert.Equal(shown, Departments.arrDepartments.Cast(Of clsDepartment).Select(Function(d) d.FullName).ToArray)
         Finally
             SettingsBS = saved
         End Try
