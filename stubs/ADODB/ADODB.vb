@@ -2,8 +2,8 @@
 ' server reads Exchange contact folders through over WebDAV. No Exchange server can be had, so a
 ' folder URL is served from a contact file (see ContactStore.vb): the URL's path below the Data
 ' folder, plus ".csv" (http://host/Exchange/user/Contacts -> Data\Exchange\user\Contacts.csv).
-' The columns are the WebDAV property names (urn:schemas:contacts:...). Only the members the
-' server calls.
+' The columns are the WebDAV property names (urn:schemas:contacts:...); a folder search lists the
+' directories and contact files below the folder's directory. Only the members the callers use.
 
 <ProgId("ADODB.Connection")>
 Public Class Connection
@@ -37,11 +37,26 @@ Public Class Recordset
     Public Sub Open(ByVal Source As String, ByVal ActiveConnection As Connection)
         If ActiveConnection Is Nothing OrElse ActiveConnection.State = 0 Then Throw New COMException("The connection is closed.")
         Dim first As Integer = Source.IndexOf(""""c)
-        Dim last As Integer = Source.LastIndexOf(""""c)
+        Dim last As Integer = Source.IndexOf(""""c, first + 1)
         If first < 0 OrElse last <= first Then Throw New COMException("Syntax error in the search: " & Source)
         Dim folder As New Uri(Source.Substring(first + 1, last - first - 1))
-        mRecords = ContactStore.ReadRecords(Uri.UnescapeDataString(folder.AbsolutePath).TrimStart("/"c).TrimEnd("/"c) & ".csv")
+        Dim name As String = Uri.UnescapeDataString(folder.AbsolutePath).TrimStart("/"c).TrimEnd("/"c)
         mPosition = 0
+        If Source.IndexOf("""DAV:isfolder""=true", StringComparison.OrdinalIgnoreCase) < 0 Then
+            mRecords = ContactStore.ReadRecords(name & ".csv")
+            Return
+        End If
+        ' The folder search: the subfolders are the directories and contact files below the folder's
+        ' directory, one record each with the folder name (DAV:displayname) as its only field.
+        mRecords = New List(Of Dictionary(Of String, String))
+        Dim dir As String = ContactStore.FullPath(name)
+        If Not Directory.Exists(dir) Then Return
+        Dim names As New SortedSet(Of String)
+        For Each d As String In Directory.GetDirectories(dir) : names.Add(Path.GetFileName(d)) : Next
+        For Each f As String In Directory.GetFiles(dir, "*.csv") : names.Add(Path.GetFileNameWithoutExtension(f)) : Next
+        For Each n As String In names
+            mRecords.Add(New Dictionary(Of String, String) From {{"DAV:displayname", n}})
+        Next
     End Sub
 
     Public ReadOnly Property RecordCount As Integer

@@ -108,6 +108,62 @@ Public Class PhonebookTests
         Assert.Equal({"Carl Miller,00301234567,1B,,2,,,", "Dora Lee,3456,2B,,2,,,"}, File.ReadAllLines(cache, Encoding.Unicode))
     End Sub
 
+    ''' <summary>LDAP (services.sh: slapd on 3899): Read Data searches the directory through MainForm's worker.</summary>
+    <Fact>
+    Public Sub LdapBook_ReadDataSearchesTheDirectoryThroughTheWorker()
+        ShowPage("PHONEBOOK")
+        Dim book As AllPhoneBooks.strucPhonebook = UI(Function()
+                                                          With Window()
+                                                              RemoveAllBooks(Window)
+                                                              AddBook(Window, "Staff", 5)
+                                                              .Phonebook_txtLDAPServer.Text = "127.0.0.1"
+                                                              .Phonebook_txtLDAPPort.Text = "3899"
+                                                              .Phonebook_txtLDAPDN.Text = "ou=people,dc=powerdirectory,dc=test"
+                                                              .Phonebook_TabControl.SelectedTab = .FieldPage
+                                                              .Phonebook_cboFieldName1.Text = "cn"
+                                                              .Phonebook_cboFieldID.Text = "employeeNumber"
+                                                              .Phonebook_lviewFieldPhone.Items.Clear()
+                                                              .Phonebook_lviewFieldPhone.Items.Add(New ListViewItem("telephoneNumber") With {.Tag = New AllPhoneBooks.clsFieldPhoneData With {.FieldName = "telephoneNumber", .Attribute = AllPhoneBooks.enumAttribute.Business}})
+                                                              .Phonebook_TabControl.SelectedTab = .DataPage
+                                                              .Phonebook_cmdReadData.PerformClick()
+                                                              Return CType(.Phonebook_lviewPhonebooks.Items(0).Tag, AllPhoneBooks.strucPhonebook)
+                                                          End With
+                                                      End Function)
+        Assert.True(WaitUntil(Function() GridRows(book).Count = 2, 30))
+        Assert.Contains(UI(Function() GridRows(book)), Function(r) r.Contains("Anna Smith") And r.Contains("0301234567"))
+    End Sub
+
+    ''' <summary>Exchange (EWS stand-in in stubs/, a folder per directory below Data): the browser lists the mailbox's folders and OK takes one.</summary>
+    <Theory>
+    <InlineData(0)>
+    <InlineData(1)>
+    Public Sub ExchangeBook_FolderBrowserListsAndTakesAFolder(ByVal method As Integer)
+        ' EWS (1) lists the directories below Data\Contacts, WebDAV (0) those below Data\Exchange\<user>.
+        Directory.CreateDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Contacts", "Team"))
+        Directory.CreateDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Exchange", "jdoe", "Team"))
+        ShowPage("PHONEBOOK")
+        UI(Sub()
+               RemoveAllBooks(Window)
+               AddBook(Window, "Ex", 1)
+               Window.Phonebook_txtMSExchangeUser.Text = "DOM\jdoe"
+               Window.Phonebook_txtMSExchangeServer.Text = "127.0.0.1"
+               If method = 0 Then Window.Phonebook_radMSExchangeMethod0.Checked = True Else Window.Phonebook_radMSExchangeMethod1.Checked = True
+               Window.Phonebook_radMSExchangeUser1.Checked = True
+           End Sub)
+        UIPost(Sub() Window.Phoenbook_cmdMSExchangeFolder.PerformClick())
+        Assert.True(WaitUntil(Function() MSExchangeFolderWindow IsNot Nothing AndAlso MSExchangeFolderWindow.Visible AndAlso MSExchangeFolderWindow.TreeViewFolder.Nodes.Count = 1 AndAlso MSExchangeFolderWindow.TreeViewFolder.Nodes(0).Nodes.Count > 0))
+        UI(Sub()
+               With MSExchangeFolderWindow
+                   Assert.Equal("Exchange/jdoe", .TreeViewFolder.Nodes(0).Text)
+                   .TreeViewFolder.SelectedNode = .TreeViewFolder.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Team")
+                   .OK_Button.PerformClick()
+               End With
+           End Sub)
+        Assert.True(WaitUntil(Function() Not MSExchangeFolderWindow.Visible))
+        ' Only EWS folders carry an ID.
+        Assert.Equal({"Team", If(method = 1, "Contacts/Team", "")}, UI(Function() {Window.Phonebook_txtMSExchangeFoldername.Text, Window.Phonebook_txtMSExchangeFolderID.Text}))
+    End Sub
+
     <Fact>
     Public Sub FileBook_FieldsComeFromTheFileTheAddFormMapsAPhoneFieldAndReadDataFillsTheGrid()
         Start()
@@ -128,7 +184,7 @@ Public Class PhonebookTests
            End Sub)
         For Each f As String() In {New String() {"Phone", "1"}, New String() {"Mobile", "3"}}
             UIPost(Sub() Window.Phonebook_cmdFieldAdd.PerformClick())
-            Assert.True(WaitUntil(Function() PropertiesFieldsAddWindow IsNot Nothing AndAlso PropertiesFieldsAddWindow.Visible))
+            Assert.True(WaitUntil(Function() PropertiesFieldsAddWindow IsNot Nothing AndAlso PropertiesFieldsAddWindow.Visible AndAlso PropertiesFieldsAddWindow.cboAttribute.SelectedIndex = 0))
             UI(Sub()
                    With PropertiesFieldsAddWindow
                        Assert.Equal(4, .cboField.Items.Count)
@@ -231,6 +287,26 @@ Public Class PhonebookTests
         Assert.Equal({"5  Sales", "7  Lab"}, Departments.arrDepartments.Select(Function(d) d.FullName))
         Assert.True(Departments.arrDepartments(1).useNumberPlan)
         Assert.Equal("40", Departments.arrDepartments(1).NumberPlan.strAreaCode)
+    End Sub
+
+    ''' <summary>The department's own plan: the dialog shows the interim plan and keeps the edit when closed.</summary>
+    <Fact>
+    Public Sub Departments_NumberingPlanDialogEditsThePlan()
+        ShowPage("PHONEBOOK")
+        UI(Sub()
+               Window.phonebook_TabControlMain.SelectedTab = Window.phonebook_tabmainadvanced
+               Departments.InterimNumberPlan.strAreaCode = "40"
+               Window.NumberingPlan_chkDepUseNumberPlan.Checked = True
+           End Sub)
+        UIPost(Sub() Window.NumberingPlan_cmdDepNumberPlan.PerformClick())
+        Assert.True(WaitUntil(Function() NumberingPlanWindow IsNot Nothing AndAlso NumberingPlanWindow.Visible))
+        UI(Sub()
+               Assert.Equal("40", NumberingPlanWindow.Numberingplan_txtArea.Text)
+               NumberingPlanWindow.Numberingplan_txtArea.Text = "30"
+               NumberingPlanWindow.cmdClose.PerformClick()
+           End Sub)
+        Assert.True(WaitUntil(Function() Not NumberingPlanWindow.Visible))
+        Assert.Equal("30", Departments.InterimNumberPlan.strAreaCode)
     End Sub
 
 
