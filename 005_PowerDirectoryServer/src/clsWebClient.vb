@@ -2253,9 +2253,9 @@ Public Class clsWebClient
 						For Each p In colResult
 
 							sb.AppendLine("<MenuItem>")
-							sb.AppendLine("<Name>" & p.Name & "  " & p.Number & "</Name")
-							sb.AppendLine("<URL></URL")
-							sb.AppendLine("</MenuItem")
+							sb.AppendLine("<Name>" & p.Name & "  " & p.Number & "</Name>")
+							sb.AppendLine("<URL></URL>")
+							sb.AppendLine("</MenuItem>")
 							Exit For
 						Next
 					Catch

@@ -45,7 +45,9 @@ Public Class WebServerTests
         Assert.Contains("<CiscoIPPhoneInput>", Xml("Cisco/XML/Search.xml"))
         Dim menu As String = Xml("Cisco/XML/Search.xml?SearchFor=Smith")
         Assert.Contains("<MenuItem><Name>John Smith  +49 89 1234</Name><URL>Dial:", menu)
-        Assert.Contains("<Name>Mary Smith  +49 89 1235", Xml("Cisco/XML/SearchIncoming.xml?SearchFor=+49891235"))
+        Dim incoming As New System.Xml.XmlDocument
+        incoming.LoadXml(Xml("Cisco/XML/SearchIncoming.xml?SearchFor=+49891235"))
+        Assert.Equal("Mary Smith  +49 89 1235", incoming.SelectSingleNode("/CiscoIPPhoneMenu/MenuItem/Name").InnerText)
     End Sub
 
     <Fact>
