@@ -142,6 +142,7 @@ Public Class PDClientForm
             PDCommon.setup()
             WaitWindow.Visible = False
         Catch ex As Exception
+            WaitWindow.Visible = False
             MsgBox(ex.Message)
         End Try
 
@@ -546,7 +547,7 @@ Public Class PDClientForm
         For Each singleProcess As Process In processes
             If singleProcess.Id <> currentProcess.Id Then
                 If Assembly.GetExecutingAssembly().Location = _
-                  currentProcess.MainModule.FileName Then
+                  singleProcess.MainModule.FileName Then
                     Return singleProcess
                 End If
             End If
