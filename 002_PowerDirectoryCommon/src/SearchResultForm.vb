@@ -19,6 +19,8 @@ Public Class SearchResultForm
     Private GUIColorList1 As Color = Color.Beige
     Private GUIColorList2 As Color = Color.White
 
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
     Public Sub FillList()
         Try
             With DataGridView1
@@ -143,12 +145,14 @@ Public Class SearchResultForm
 #Region "Events"
 
     Private Sub DataGridView1_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
+        If e.RowIndex < 0 Then Exit Sub
         Dim cell As DataGridViewCell = DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex)
         ' Columns are matched by Index, which user reordering does not change. enumCols must
         ' follow the designer's column order: Name, Phone, Email, Address, Phonebook.
         Select Case e.ColumnIndex - 1
             Case enumCols.PHONE - 1
-                Dim tag As String = cell.Value.ToString
+                Dim tag As String = CStr(cell.Tag)
+                If tag = "" Then tag = cell.Value.ToString
                 ClickDial(tag)
                 Me.Close()
 
@@ -245,7 +249,7 @@ Public Class SearchResultForm
     Private Sub DataGridView1_Sorted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridView1.Sorted
         Dim row As Integer
         Try
-            With CType(sender, DataGridView)
+            With DataGridView1
                 For row = 0 To .RowCount - 1
                     If row Mod 2 = 0 Then
                         .Rows(row).DefaultCellStyle.BackColor = GUIColorList1
@@ -273,7 +277,12 @@ Public Class SearchResultForm
 
         Try   ' Fügen Sie Initialisierungen nach dem Aufruf von InitializeComponent() hinzu.
             Me.Text = "Search Results"
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.resPDCommon.logo.GetHicon)
+            Dim hIcon As IntPtr = My.Resources.resPDCommon.logo.GetHicon
+            Try
+                Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+            Finally
+                DestroyIcon(hIcon)
+            End Try
         Catch
         End Try
 
