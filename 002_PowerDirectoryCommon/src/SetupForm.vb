@@ -1,5 +1,6 @@
 Public Class SetupForm
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
     ''' <summary>
     ''' ServerAdd touches controls, so it must run on the form's UI thread.
     ''' </summary>
@@ -19,7 +20,10 @@ Public Class SetupForm
         ' Dieser Aufruf ist für den Designer erforderlich.
         InitializeComponent()
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
-        Try : Me.Icon = Drawing.Icon.FromHandle(My.Resources.resPDCommon.logo.GetHicon) : Catch : End Try
+        Try
+            Dim hIcon As IntPtr = My.Resources.resPDCommon.logo.GetHicon
+            Try : Me.Icon = DirectCast(Drawing.Icon.FromHandle(hIcon).Clone, Drawing.Icon) : Finally : DestroyIcon(hIcon) : End Try
+        Catch : End Try
     End Sub
 
     Public Sub ServerAdd(ByVal strItem As String)
@@ -247,16 +251,17 @@ Public Class SetupForm
     End Sub
     Private Sub panInfo_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles panInfo.Paint
         Try
-            Dim myPen As System.Drawing.Pen = New System.Drawing.Pen(System.Drawing.Color.Black, 1)
+            Using myPen As System.Drawing.Pen = New System.Drawing.Pen(System.Drawing.Color.Black, 1)
             Dim srect As New Rectangle
-            srect = e.ClipRectangle
-            srect = e.ClipRectangle
+            srect = panInfo.ClientRectangle
+            srect = panInfo.ClientRectangle
             ' The width and height are reduced by one so that the right and bottom edges of the
             ' dotted frame fall inside the area.
             srect.Width -= 1
             srect.Height -= 1
             myPen.DashPattern = New Single() {1.0F, 1.0F}
             e.Graphics.DrawRectangle(myPen, srect)
+            End Using
         Catch ex As Exception
         End Try
     End Sub
