@@ -1011,7 +1011,7 @@ Public Class AllPhoneBooks
         ' Starts background synchronisation for one book only: the first queued book that is not
         ' yet loaded and passes the startup filter. A BackgroundWorker cannot run twice at once,
         ' so Exit For follows each RunWorkerAsync.
-        Dim myTimerForceBusyTimer As Double = Microsoft.VisualBasic.Timer
+        Dim myTimerForceBusyTimer As System.Diagnostics.Stopwatch = System.Diagnostics.Stopwatch.StartNew()
         Dim InitializationSurelyStarted As Boolean = False
         Dim sLotusFolderName As String = ""
         Dim myOutlookPhonebook As strucPhonebook
@@ -1028,7 +1028,7 @@ Public Class AllPhoneBooks
             ' Waits up to about 3 seconds for the worker to finish. DoEvents is needed because
             ' IsBusy only turns False once the worker's completion is processed on this UI thread,
             ' which cannot happen while the thread just sleeps.
-            While (Microsoft.VisualBasic.Timer - myTimerForceBusyTimer < 3) And (MainWindow.OutlookAddressListBackGroundWorker.IsBusy)
+            While (myTimerForceBusyTimer.Elapsed.TotalSeconds < 3) And (MainWindow.OutlookAddressListBackGroundWorker.IsBusy)
                 Threading.Thread.Sleep(10)
                 Application.DoEvents()
             End While
@@ -1554,6 +1554,7 @@ Public Class AllPhoneBooks
             End Try
 
             SetNumberOfRecords(Phonebook)
+            FillDataGrid = True
 
         Catch ex As Exception
         End Try
@@ -2258,7 +2259,7 @@ setStatus:
         ' characters of these names, which is why the list stops at 99.
         Dim retList As New ArrayList
         Dim myField As String
-        Dim recordReader As IO.StreamReader
+        Dim recordReader As IO.StreamReader = Nothing
         Dim line As String = ""
         Dim fullFileName As String = ""
         Dim fieldArray As ArrayList
@@ -2293,6 +2294,7 @@ setStatus:
                 Next
             End If
         Catch
+            If recordReader IsNot Nothing Then recordReader.Close()
         End Try
 
         Return retList
@@ -2479,11 +2481,14 @@ setStatus:
                                                 ' With a record description the first line is the
                                                 ' header. Each configured field name is searched in
                                                 ' it with an exact, case-sensitive match against
-                                                ' untrimmed header fields. IndexOf's -1 plus 1 turns
+                                                ' the trimmed header fields. IndexOf's -1 plus 1 turns
                                                 ' a missing name into 0, meaning the column is not
                                                 ' read. The header itself is not stored; the next
                                                 ' line is read as the first record.
                                                 arrName = GetArrayFromSeparatedString(line, separator)
+                                                For intCol As Integer = 0 To arrName.Count - 1
+                                                    arrName(intCol) = CStr(arrName(intCol)).Trim
+                                                Next
                                                 If myBook.FieldName1.Trim().Length > 0 Then
                                                     posname1 = arrName.IndexOf(myBook.FieldName1) + 1
                                                 End If
@@ -2714,6 +2719,7 @@ setStatus:
                     recordReader.Close()
                 Catch
                 End Try
+                ReadBook = True
 
             Case Else
                 ReadBook = False
@@ -2776,7 +2782,7 @@ setStatus:
                                 myArray.Add(line.Substring(i + 1, line.Length - i - 2))
                                 Exit For
                             Else
-                                myArray.Add(line.Substring(i + 1, myStringPos - i))
+                                myArray.Add(line.Substring(i + 1, myStringPos - i - 1))
                                 i = myStringPos
                             End If
                         Else
