@@ -55,10 +55,10 @@ Public Class MSExchangeFolderForm
             Loop While True
         Catch
         End Try
-        ' With no named node on the path, the full URLBase is returned even when withoutURLBase is
+        ' With no named node on the path, the full URLBase is returned unless withoutURLBase is
         ' True.
         If (TargetPath.Length = 0) Then
-            TargetPath = URLBase
+            If withoutURLBase = False Then TargetPath = URLBase
         Else
             If withoutURLBase = False Then
                 If (URLBase.EndsWith("/") = False) Then
@@ -127,9 +127,9 @@ Public Class MSExchangeFolderForm
                             ' The SortedList makes the nodes appear sorted by the default comparer
                             ' rather than in server order.
                             sl.Add(stringValue, stringValue)
-                            oRs.MoveNext()
                         Catch
                         End Try
+                        oRs.MoveNext()
                     Loop
                     Dim sdi As IDictionaryEnumerator = sl.GetEnumerator()
                     Do While sdi.MoveNext()
@@ -237,6 +237,9 @@ Public Class MSExchangeFolderForm
                 End If
             End With
         Catch
+            Try
+                oRs.Close()
+            Catch : End Try
         End Try
 
         ' Restore the default cursor.
