@@ -123,6 +123,10 @@ Partial Public Class MainForm
             Return graphicsObject.GetPixel(x, y)
 
         Catch
+        Finally
+            destGraphics.Dispose()
+            sourceGraphics.Dispose()
+            graphicsObject.Dispose()
         End Try
 
     End Function 'getColorFromPoint
@@ -157,10 +161,17 @@ Partial Public Class MainForm
                 destGraphics.ReleaseHdc(destDeviceContext)
                 Return graphicsObject
             Catch
+                destGraphics.Dispose()
+                graphicsObject.Dispose()
                 Return Nothing
             End Try
         Catch
+            If destGraphics IsNot Nothing Then destGraphics.Dispose()
+            If graphicsObject IsNot Nothing Then graphicsObject.Dispose()
             Return Nothing
+        Finally
+            If destGraphics IsNot Nothing Then destGraphics.Dispose()
+            If sourceGraphics IsNot Nothing Then sourceGraphics.Dispose()
         End Try
     End Function
 
@@ -312,11 +323,12 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Every close request is cancelled and the window only hidden, including Close() calls from
+    ''' Every close request, except when the Windows session ends, is cancelled and the window only hidden, including Close() calls from
     ''' code. The process ends only through End, in WindowsClose or the Disposed handler.
     ''' </summary>
     Private Sub MainForm_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
+            If e.CloseReason = CloseReason.WindowsShutDown Then Exit Sub
             e.Cancel = True
             Me.Hide()
         Catch
