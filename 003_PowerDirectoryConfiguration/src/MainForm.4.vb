@@ -165,7 +165,7 @@ Partial Public Class MainForm
                                                         objFolder = Nothing
                                                         objFolder = objContact.Fields(&H3A15001F)
                                                         strCompany = CStr(objFolder.Value)
-                                                        strCompany = strEmail.Replace(",", " ")
+                                                        strCompany = strCompany.Replace(",", " ")
                                                     Catch
                                                     End Try
 
@@ -265,7 +265,7 @@ Partial Public Class MainForm
 
                                                     'at last add record if no phone present...
                                                     strPart = "Part 9"
-                                                    If structPhonebookRecord.Name.Length > 0 Then
+                                                    If structPhonebookRecord.Name.Length > 0 AndAlso Not Object.Equals(structPhonebookRecord.PhoneBookGUID, gOLPhonebookWork.GUID) Then
                                                         structPhonebookRecord.PhoneBookGUID = gOLPhonebookWork.GUID
                                                         gOLPhonebookWork.Data.Add(structPhonebookRecord)
                                                     End If
@@ -533,7 +533,7 @@ Partial Public Class MainForm
                                                     Catch
                                                     End Try
                                                     structPhonebookRecord.ID = strID & "H"
-                                                    structPhonebookRecord.DataSource = enumDataSource.OutlookAdressList
+                                                    structPhonebookRecord.DataSource = enumDataSource.DavidContacts
                                                     structPhonebookRecord.PhoneBookGUID = gOLPhonebookWork.GUID
                                                     gOLPhonebookWork.Data.Add(structPhonebookRecord)
                                                 End If
@@ -558,7 +558,7 @@ Partial Public Class MainForm
                                                     Catch
                                                     End Try
                                                     structPhonebookRecord.ID = strID & "B"
-                                                    structPhonebookRecord.DataSource = enumDataSource.OutlookAdressList
+                                                    structPhonebookRecord.DataSource = enumDataSource.DavidContacts
                                                     structPhonebookRecord.PhoneBookGUID = gOLPhonebookWork.GUID
                                                     gOLPhonebookWork.Data.Add(structPhonebookRecord)
                                                 End If
@@ -582,7 +582,7 @@ Partial Public Class MainForm
                                                     Catch
                                                     End Try
                                                     structPhonebookRecord.ID = strID & "M"
-                                                    structPhonebookRecord.DataSource = enumDataSource.OutlookAdressList
+                                                    structPhonebookRecord.DataSource = enumDataSource.DavidContacts
                                                     structPhonebookRecord.PhoneBookGUID = gOLPhonebookWork.GUID
                                                     gOLPhonebookWork.Data.Add(structPhonebookRecord)
                                                 End If
@@ -1734,7 +1734,7 @@ Partial Public Class MainForm
                     Try
                         myConnection.Open()
 
-                    Catch ex As SqlClient.SqlException
+                    Catch ex As Odbc.OdbcException
                         log_add("FILE", "ODBC-connection to " & gOLPhonebookWork.ODBCName & " failed: " & ex.Message)
                     End Try
 
@@ -1872,7 +1872,7 @@ Partial Public Class MainForm
 
                                         ' The ID suffix, data source and GUID are set last,
                                         ' after the attribute rules.
-                                        structPhonebookRecord.DataSource = enumDataSource.SQL
+                                        structPhonebookRecord.DataSource = enumDataSource.ODBC
                                         structPhonebookRecord.PhoneBookGUID = gOLPhonebookWork.GUID
 
                                     Catch
@@ -2098,7 +2098,7 @@ Partial Public Class MainForm
                                                         Catch
                                                         End Try
 
-                                                        structPhonebookRecord.ID = structPhonebookRecord.ID & structPhonebookRecord.AttributeChar
+                                                        structPhonebookRecord.ID = strName1 & structPhonebookRecord.AttributeChar
                                                         structPhonebookRecord.DataSource = enumDataSource.MSExchange
                                                         structPhonebookRecord.PhoneBookGUID = gOLPhonebookWork.GUID
                                                         gOLPhonebookWork.Data.Add(structPhonebookRecord)
@@ -2171,8 +2171,8 @@ Partial Public Class MainForm
 
                                 Dim item As Microsoft.Exchange.WebServices.Data.Item
                                 For Each item In FindResults.Items
-                                    MyContact = DirectCast(item, Microsoft.Exchange.WebServices.Data.Contact)
                                     Try
+                                        MyContact = DirectCast(item, Microsoft.Exchange.WebServices.Data.Contact)
                                         strName1 = ""
                                         strEMail1 = ""
                                         strAddress2 = "" : strNumber1 = "" : strCompany1 = ""
@@ -2266,13 +2266,13 @@ Partial Public Class MainForm
                                                 structPhonebookRecord.Company = strCompany1
 
                                                 Try
-                                                    If structPhonebookRecord.Attribute = enumAttribute.Undefined Then
+                                                    If structPhonebookRecord.Number.Length > 0 Then
                                                         If structPhonebookRecord.Number.Length <= SettingsBS.intMaxDigitInternalNumber Then structPhonebookRecord.Attribute = enumAttribute.Intern
                                                     End If
                                                 Catch
                                                 End Try
 
-                                                structPhonebookRecord.ID = structPhonebookRecord.ID & structPhonebookRecord.AttributeChar
+                                                structPhonebookRecord.ID = strName1 & structPhonebookRecord.AttributeChar
                                                 structPhonebookRecord.DataSource = enumDataSource.MSExchange
                                                 structPhonebookRecord.PhoneBookGUID = gOLPhonebookWork.GUID
                                                 gOLPhonebookWork.Data.Add(structPhonebookRecord)
@@ -2415,7 +2415,7 @@ Partial Public Class MainForm
                                         Catch
 
                                         End Try
-                                        structPhonebookRecord.ID = structPhonebookRecord.ID & structPhonebookRecord.AttributeChar
+                                        structPhonebookRecord.ID = strName1 & structPhonebookRecord.AttributeChar
 
                                         structPhonebookRecord.DataSource = enumDataSource.Google
                                         structPhonebookRecord.PhoneBookGUID = gOLPhonebookWork.GUID
