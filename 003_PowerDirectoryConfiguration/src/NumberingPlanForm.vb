@@ -7,15 +7,18 @@ Public Class NumberingPlanForm
    Private Sub NumberingPlanForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
       Try
          ' Closing always replaces the plan with a new clsDialNumberPlan, so any field not copied
-         ' below keeps that class's defaults. An empty or non-numeric max-digits entry makes CInt
-         ' throw, and the outer Catch then skips the country and access-delivered fields.
+         ' below keeps that class's defaults. An empty or non-numeric max-digits entry leaves that
+         ' field at its default, and the remaining fields are still copied.
          Departments.InterimNumberPlan = New clsDialNumberPlan
          Departments.InterimNumberPlan.strLineAccess = Me.Numberingplan_txtAccess.Text
          Departments.InterimNumberPlan.strAreaCode = Me.Numberingplan_txtArea.Text
          Departments.InterimNumberPlan.strAreaCodeAlternative = Me.Numberingplan_txtArea2.Text
          Departments.InterimNumberPlan.strPredigitsNational = Me.Numberingplan_txtNational.Text
          Departments.InterimNumberPlan.strPredigitsInternational = Me.Numberingplan_txtInternational.Text
-         Departments.InterimNumberPlan.intMaxDigitInternalNumber = CInt(Me.Numberingplan_txtMaxDigits.Text)
+         Try
+            Departments.InterimNumberPlan.intMaxDigitInternalNumber = CInt(Me.Numberingplan_txtMaxDigits.Text)
+         Catch
+         End Try
          Departments.InterimNumberPlan.strCountryCodeName = Me.Numberingplan_cboCountry.Text
          Try
             Dim tmpCountryCode As String = Me.Numberingplan_cboCountry.Text.Trim
