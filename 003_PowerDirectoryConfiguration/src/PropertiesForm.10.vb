@@ -430,7 +430,7 @@ Partial Public Class PropertiesForm
     End Sub
 
     Private Sub Phonebook_cmdRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Phonebook_cmdRefresh.Click
-        Dim start As Double
+        Dim start As System.Diagnostics.Stopwatch
 
         ' An enabled Stop button is taken to mean the service is running. Otherwise only a message
         ' is shown.
@@ -442,8 +442,8 @@ Partial Public Class PropertiesForm
                 ' With no UDP data received yet, a connect is started and the loop waits up to 3
                 ' seconds. DoEvents keeps messages flowing so the flag can change during the wait.
                 TraceWindow.cmdConnect_Click(Nothing, Nothing)
-                start = Microsoft.VisualBasic.DateAndTime.Timer
-                While TraceWindow.boolUDPDatareceived = False AndAlso Microsoft.VisualBasic.DateAndTime.Timer - start < 3.0
+                start = System.Diagnostics.Stopwatch.StartNew()
+                While TraceWindow.boolUDPDatareceived = False AndAlso start.Elapsed.TotalSeconds < 3.0
                     Application.DoEvents()
                 End While
             End If
@@ -564,14 +564,15 @@ Partial Public Class PropertiesForm
         Try
             Dim myPen As New Pen(Color.Black, 1.0F)
             Dim rec As New Rectangle()
-            rec = e.ClipRectangle
+            rec = About_pnlMail.ClientRectangle
             ' DrawRectangle covers Width+1 by Height+1 pixels, so shrinking by one keeps the right
-            ' and bottom lines inside the clip area.
+            ' and bottom lines inside the panel.
             rec.Width = rec.Width - 1
             rec.Height = rec.Height - 1
             ' Dashes and gaps of one unit each give a dotted border.
             myPen.DashPattern = New Single() {1.0F, 1.0F}
             e.Graphics.DrawRectangle(myPen, rec)
+            myPen.Dispose()
         Catch ex As Exception
 
         End Try
