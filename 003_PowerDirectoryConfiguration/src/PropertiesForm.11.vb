@@ -290,11 +290,11 @@ Partial Public Class PropertiesForm
                         Next
                     Case Keys.C     'Copy
                         Dim myItems As New ArrayList
-                        Dim Item As String
+                        Dim Item As clsDepartment
                         Dim strBuffer As String = ""
 
                         For Each Item In NumberingPlan_lstDep.SelectedItems
-                            myItems.Add(Item)
+                            myItems.Add(Item.FullName)
                         Next
                         strBuffer = Join(myItems.ToArray(), vbNewLine)
                         Clipboard.SetData(DataFormats.Text, strBuffer)
@@ -368,7 +368,7 @@ Partial Public Class PropertiesForm
 
         Try
             NumberingPlanWindow = New NumberingPlanForm()
-            NumberingPlanWindow.Location = New Point(NumberingPlanWindow.Left + (Me.Width - NumberingPlanWindow.Width) / 2, NumberingPlanWindow.Top + (Me.Height - NumberingPlanWindow.Height) / 2)
+            NumberingPlanWindow.Location = New Point(Me.Left + (Me.Width - NumberingPlanWindow.Width) / 2, Me.Top + (Me.Height - NumberingPlanWindow.Height) / 2)
             ' In control text, & marks an access key. It is removed so the resource text does not
             ' show a literal ampersand in the title bar.
             NumberingPlanWindow.Text = arrRes(SettingsBS.resvar, 230).Replace("&", "") & "  -  " & Numberingplan_cboDepID.Text & "   " & NumberingPlan_txtDep.Text
