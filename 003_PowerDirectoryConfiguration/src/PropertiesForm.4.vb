@@ -169,7 +169,7 @@ Partial Public Class PropertiesForm
         Try
 
 
-            Me.Size = New System.Drawing.Size(tmpHeight, tmpWidth)
+            Me.Size = New System.Drawing.Size(tmpWidth, tmpHeight)
 
             ' Backup original settings in case all is not saved
             SettingsBS_Saved = New clsStructINISettings
