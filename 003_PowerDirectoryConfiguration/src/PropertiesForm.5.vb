@@ -16,8 +16,8 @@ Partial Public Class PropertiesForm
         Catch
         End Try
         Try
-            p = Nothing
-            p2 = New Pen(GUIColor2, 1.0F)
+            If p IsNot Nothing Then p.Dispose()
+            If p2 IsNot Nothing Then p2.Dispose()
 
         Catch
         End Try
@@ -87,7 +87,7 @@ Partial Public Class PropertiesForm
                 Try
                     sList = line(i - 1)
                     sList = sList.Trim
-                    If sList.Length > 0 Then NumberingPlan_EmergencyList.Items.Add(line(i - 1))
+                    If sList.Length > 0 Then NumberingPlan_EmergencyList.Items.Add(sList)
                 Catch
                 End Try
                 i = i + 1
