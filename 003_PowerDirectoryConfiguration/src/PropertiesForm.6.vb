@@ -744,6 +744,10 @@ Partial Public Class PropertiesForm
             End Try
 
         Catch
+            ' Loading did not finish, so the next selection reloads and the partly filled
+            ' controls are not saved into this phonebook.
+            PhonebookLastSelectedIndex = -1
+            Me.PhonebookCurrent = Nothing
         End Try
 
     End Sub
