@@ -232,6 +232,7 @@ Partial Public Class PropertiesForm
             End If
         Catch
         End Try
+        dlg.Dispose()
         ' Focus goes back to the combo, and END moves the caret to the end of the new text.
         ' Switching DropDownStyle away and back recreates the control, which closes the list the
         ' DropDown event had opened.
@@ -426,7 +427,10 @@ Partial Public Class PropertiesForm
                     Phonebook_cboFieldID.Items.Add(cFieldname)
                 Next
             End If
-        Catch
+        Catch ex As Exception
+            log_add("PHONEBOOK", "Cannot read field list: " & ex.Message)
+            Cursor.Current = Cursors.Default
+            MessageBox.Show(Me, "Cannot read field list: " & ex.Message)
         End Try
         Cursor.Current = Cursors.Default
     End Sub
