@@ -116,6 +116,7 @@ Partial Public Class PropertiesForm
 			End If
 		Catch ex As Exception
 		End Try
+		fOpen.Dispose()
 		' The caret goes to the end of the path. Setting DropDownStyle to Simple and back
 		' recreates the box, which closes the list the DropDown event opened. sender is
 		' late-bound, so only a ComboBox can raise this.
@@ -164,6 +165,7 @@ Partial Public Class PropertiesForm
 			End If
 		Catch ex As Exception
 		End Try
+		fOpen.Dispose()
 		sender.focus()
 		SendKeys.SendWait("{END}")
 		sender.DropDownStyle = ComboBoxStyle.Simple
@@ -304,9 +306,9 @@ Partial Public Class PropertiesForm
 		End Try
 		Try
 			CountriesWindow = New CountriesForm
-			' The dialog is centred by this form's size: with this form 800 wide and the dialog
-			' 400, Left moves by 200.
-			CountriesWindow.Location = New System.Drawing.Point(CountriesWindow.Left + (Me.Width - CountriesWindow.Width) / 2, CountriesWindow.Top + (Me.Height - CountriesWindow.Height) / 2)
+			' The dialog is centred on this form: with this form 800 wide and the dialog
+			' 400, it sits 200 right of this form's left edge.
+			CountriesWindow.Location = New System.Drawing.Point(Me.Left + (Me.Width - CountriesWindow.Width) / 2, Me.Top + (Me.Height - CountriesWindow.Height) / 2)
 			CountriesWindow.ShowDialog()
 		Catch ex As Exception
 		End Try
