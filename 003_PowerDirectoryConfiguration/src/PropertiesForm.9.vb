@@ -611,6 +611,7 @@ Partial Public Class PropertiesForm
 
         Try
             If Me.lstDevice.Items.Count > 0 Then
+                Me.Security_lblDeviceHint.Visible = False
             Else
                 Me.Security_lblDeviceHint.Visible = True
             End If
@@ -625,6 +626,7 @@ Partial Public Class PropertiesForm
 
         Try
             If Me.lstIPAddresses.Items.Count > 0 Then
+                Me.Security_lblIPAddressesHint.Visible = False
             Else
                 Me.Security_lblIPAddressesHint.Visible = True
             End If
