@@ -70,6 +70,7 @@ Public Class Splash
             brushRect.Width = brushRect.Width * 3
             backgroundBrush = New Drawing2D.LinearGradientBrush(brushRect, Color.WhiteSmoke, Color.Transparent, Drawing2D.LinearGradientMode.BackwardDiagonal)
             e.Graphics.FillRectangle(backgroundBrush, brushRect)
+            backgroundBrush.Dispose()
 
             ' Lower band starts where the upper one ends and keeps its height, so its bottom part
             ' is clipped.
@@ -77,6 +78,7 @@ Public Class Splash
             brushRect.Location = NewPos
             backgroundBrush = New Drawing2D.LinearGradientBrush(brushRect, Color.Transparent, Color.LightSlateGray, Drawing2D.LinearGradientMode.ForwardDiagonal)
             e.Graphics.FillRectangle(backgroundBrush, brushRect)
+            backgroundBrush.Dispose()
         Catch
         End Try
     End Sub
