@@ -103,6 +103,7 @@ Partial Public Module modApplication
             strURL = strURL.Trim.ToUpper
             If strURL.Length = 0 Then Return Nothing
             strURL = strURL.Replace("HTTP://", "")
+            strURL = strURL.Replace("HTTPS://", "")
             Dim arrString() As String
             arrString = Split(strURL, "/")
             strURL = arrString(0).ToUpper
@@ -468,7 +469,7 @@ Partial Public Module modApplication
             Dim tProxy As String
             ' A Nothing argument throws here; the outer Catch swallows it and the current proxy
             ' stays.
-            If strProxy.StartsWith("http://", StringComparison.OrdinalIgnoreCase) Then
+            If strProxy.StartsWith("http://", StringComparison.OrdinalIgnoreCase) OrElse strProxy.StartsWith("https://", StringComparison.OrdinalIgnoreCase) Then
                 tProxy = strProxy
             Else
                 tProxy = "http://" & strProxy
@@ -497,11 +498,11 @@ Partial Public Module modApplication
         Catch
         End Try
         Try
-            Dim myTimer As Double
-            ' DateAndTime.Timer counts seconds since midnight. The loop pumps messages for about
-            ' 0.2 s so the hide and the Outlook release are processed before relaunch.
-            myTimer = DateAndTime.Timer
-            While DateAndTime.Timer - myTimer < 0.2
+            Dim myTimer As System.Diagnostics.Stopwatch
+            ' The loop pumps messages for about 0.2 s so the hide and the Outlook release are
+            ' processed before relaunch.
+            myTimer = System.Diagnostics.Stopwatch.StartNew()
+            While myTimer.Elapsed.TotalSeconds < 0.2
                 Application.DoEvents()
                 Thread.Sleep(10)
             End While
