@@ -157,6 +157,7 @@ Partial Public Module modApplication
         Try
             regkey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Control Panel" & "\" & "Desktop", False)
             strDragFullWindows = regkey.GetValue("DragFullWindows")
+            regkey.Close()
         Catch
         End Try
         Return strDragFullWindows = "1"
