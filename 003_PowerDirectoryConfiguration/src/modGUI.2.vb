@@ -135,9 +135,10 @@ Partial Module modGUI
     ''' </summary>
     Public Sub WindowsClosePaint2(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
         Try
-            Dim RedPen As New Drawing.Pen(GUIColorText1, 2)
-            e.Graphics.DrawLine(RedPen, 4, 4, 11, 11)
-            e.Graphics.DrawLine(RedPen, 4, 11, 11, 4)
+            Using RedPen As New Drawing.Pen(GUIColorText1, 2)
+                e.Graphics.DrawLine(RedPen, 4, 4, 11, 11)
+                e.Graphics.DrawLine(RedPen, 4, 11, 11, 4)
+            End Using
         Catch
         End Try
     End Sub
@@ -145,9 +146,10 @@ Partial Module modGUI
     Public Sub WindowsClosePaint(ByVal sender As System.Object, _
                                  ByVal e As System.Windows.Forms.PaintEventArgs)
         Try
-            Dim RedPen As New Drawing.Pen(GUIColorWindowsButton, 2)
-            e.Graphics.DrawLine(RedPen, 4, 4, 11, 11)
-            e.Graphics.DrawLine(RedPen, 4, 11, 11, 4)
+            Using RedPen As New Drawing.Pen(GUIColorWindowsButton, 2)
+                e.Graphics.DrawLine(RedPen, 4, 4, 11, 11)
+                e.Graphics.DrawLine(RedPen, 4, 11, 11, 4)
+            End Using
         Catch
         End Try
     End Sub
@@ -157,8 +159,9 @@ Partial Module modGUI
     ''' </summary>
     Public Sub WindowsMinimizePaint(ByVal sender As System.Object, _
                        ByVal e As System.Windows.Forms.PaintEventArgs)
-        Dim RedPen As New Drawing.Pen(GUIColorWindowsButton, 2)
-        e.Graphics.DrawLine(RedPen, 4, 11, 11, 11)
+        Using RedPen As New Drawing.Pen(GUIColorWindowsButton, 2)
+            e.Graphics.DrawLine(RedPen, 4, 11, 11, 11)
+        End Using
     End Sub
 
     ''' <summary>
@@ -167,8 +170,8 @@ Partial Module modGUI
     ''' </summary>
     Public Sub WindowsMaximizePaint(ByVal sender As System.Object, _
                                        ByVal e As System.Windows.Forms.PaintEventArgs)
-        Dim RedPen As New Drawing.Pen(GUIColorWindowsButton, 2)
-        Dim BlackPen As New Drawing.Pen(GUIColorWindowsButton, 1)
+        Using RedPen As New Drawing.Pen(GUIColorWindowsButton, 2)
+        Using BlackPen As New Drawing.Pen(GUIColorWindowsButton, 1)
         Dim rect As New Rectangle(4, 4, 7, 7)
 
         Dim dd As Object = rect
@@ -194,6 +197,8 @@ Partial Module modGUI
             End If
         Catch
         End Try
+        End Using
+        End Using
     End Sub
 
 
