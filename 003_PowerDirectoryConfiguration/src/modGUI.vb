@@ -44,8 +44,13 @@ Partial Module modGUI
                         DimForm.Opacity = 1.0
                         DimForm.Show()
                     Else
-                        CurrentOpacity = 0.1
-                        If Not DimForm.Visible Then DimForm.Visible = True
+                        If DimForm.Visible Then
+                            CurrentOpacity = DimForm.Opacity
+                        Else
+                            CurrentOpacity = 0.1
+                            DimForm.Opacity = CurrentOpacity
+                            DimForm.Visible = True
+                        End If
                         ' Fading in from 0.1 in steps of 0.1 every 20 ms reaches the 0.99 cap
                         ' after 9 ticks, about 180 ms.
                         OpacityDelta = 0.1
