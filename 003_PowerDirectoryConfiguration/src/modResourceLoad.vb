@@ -47,6 +47,7 @@ Module modResourceLoad
             ' When the file cannot be opened the array keeps its previous contents. Before any
             ' successful read its entries are Nothing, so the Replace calls in the loaders then
             ' throw inside their Try blocks.
+            Call log_add("FILE", "Error while opening resource file " & strf)
             Exit Sub
         End Try
 
@@ -219,6 +220,7 @@ Module modResourceLoad
             End With
         Catch
         End Try
+        Return e
     End Function
 
     ''' <summary>
