@@ -205,15 +205,16 @@ Public Class Ribbon1
 
 
         Try
+            If BrowserWindow IsNot Nothing Then BrowserWindow.Dispose()
             BrowserWindow = Nothing
 
             BrowserWindow = New BrowserForm
             ' The size must be set before Location, because the X position uses
             ' BrowserWindow.Width.
             BrowserWindow.Size = New System.Drawing.Size(750, 750)
-            ' Example: Left 100 and Width 800 give X = 900 / 2 - 375 = 75. Y is 20 pixels below
+            ' Example: Left 100 and Width 800 give X = 100 + 800 / 2 - 375 = 125. Y is 20 pixels below
             ' the inspector top.
-            BrowserWindow.Location = New System.Drawing.Point(CInt((insp.Left + insp.Width) / 2 - BrowserWindow.Width / 2), insp.Top + 20)
+            BrowserWindow.Location = New System.Drawing.Point(CInt(insp.Left + insp.Width / 2 - BrowserWindow.Width / 2), insp.Top + 20)
 
             CorrectWindowsPosition(BrowserWindow)
 
@@ -259,11 +260,12 @@ Public Class Ribbon1
 
 
         Try
+            If BrowserWindow IsNot Nothing Then BrowserWindow.Dispose()
             BrowserWindow = Nothing
 
             BrowserWindow = New BrowserForm
             BrowserWindow.Size = New System.Drawing.Size(750, 750)
-            BrowserWindow.Location = New System.Drawing.Point(CInt((insp.Left + insp.Width) / 2 - BrowserWindow.Width / 2), insp.Top + 20)
+            BrowserWindow.Location = New System.Drawing.Point(CInt(insp.Left + insp.Width / 2 - BrowserWindow.Width / 2), insp.Top + 20)
 
             CorrectWindowsPosition(BrowserWindow)
 
