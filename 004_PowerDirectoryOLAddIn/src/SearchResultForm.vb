@@ -17,6 +17,7 @@ Public Class SearchResultForm
     End Enum
     Private GUIColorList1 As Color = Color.Beige '   Beige
     Private GUIColorList2 As Color = Color.White '   White
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 #End Region
 
 
@@ -80,11 +81,13 @@ Public Class SearchResultForm
 #End Region
 
     Private Sub DataGridView1_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
+        If e.RowIndex < 0 Then Exit Sub
         Dim cell As System.Windows.Forms.DataGridViewCell = DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex)
         Select Case e.ColumnIndex - 1
             Case enumCols.PHONE - 1
                 Me.Close()
-                Dim number As String = cell.Value.ToString
+                Dim number As String = CStr(cell.Tag)
+                If number = "" Then number = cell.Value.ToString
                 ClickDial(number)
             Case enumCols.EMAIL - 1
                 Me.Close()
@@ -149,7 +152,7 @@ Public Class SearchResultForm
     ''' </summary>
     Private Sub DataGridView1_Sorted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridView1.Sorted
         Try
-            Dim dgv As DataGridView = sender
+            Dim dgv As DataGridView = DataGridView1
             For i As Integer = 0 To dgv.RowCount - 1
                 If i Mod 2 = 0 Then
                     dgv.Rows(i).DefaultCellStyle.BackColor = GUIColorList1
@@ -165,6 +168,8 @@ Public Class SearchResultForm
         InitializeComponent()
         ' Load replaces this title.
         Me.Text = "Search Results"
-        Me.Icon = Icon.FromHandle(My.Resources.resAddIn.view.GetHicon())
+        Dim hIcon As IntPtr = My.Resources.resAddIn.view.GetHicon()
+        Me.Icon = CType(Icon.FromHandle(hIcon).Clone(), Icon)
+        Try : DestroyIcon(hIcon) : Catch : End Try
     End Sub
 End Class
