@@ -224,12 +224,12 @@ Public Class SetupForm
     Private Sub panInfo_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles panInfo.Paint
 
         Try
-            Dim penBlue As New Pen(Color.Black, 1)
+            Using penBlue As New Pen(Color.Black, 1)
             Dim myRectangle As Rectangle
 
             myRectangle = New Rectangle()
             myRectangle = e.ClipRectangle
-            myRectangle = e.ClipRectangle
+            myRectangle = panInfo.ClientRectangle
             ' DrawRectangle covers Width+1 by Height+1 pixels. Shrinking by one keeps the right
             ' and bottom edges visible.
             myRectangle.Width = myRectangle.Width - 1
@@ -242,6 +242,7 @@ Public Class SetupForm
             penBlue.DashPattern = dashValues
 
             e.Graphics.DrawRectangle(penBlue, myRectangle)
+            End Using
 
         Catch ex As Exception
 
