@@ -136,7 +136,7 @@ Module modOLAddIn
                     Try
 
                         If isBackStageRunning() Then
-                            If NumberForDial = "Nothing" Then
+                            If strNumber = "Nothing" Then
                                 NumberForDial = "REQHOTKEYDIAL,X"
                             End If
                             WriteToBackStageFile(NumberForDial)
@@ -156,11 +156,11 @@ Module modOLAddIn
                 Case SetupForm.enumDialMethod.TEL
                     Dim objHTTP As New Net.WebClient
                     url = "tel://" & NumberForDial
-                    pagehtml = objHTTP.DownloadData(url)
+                    Process.Start(url)
                 Case SetupForm.enumDialMethod.WTAITEL
                     Dim objHTTP As New Net.WebClient
                     url = "wtai://" & NumberForDial
-                    pagehtml = objHTTP.DownloadData(url)
+                    Process.Start(url)
 
                 Case SetupForm.enumDialMethod.TAPI
                     TAPIDialAssisted(NumberForDial)
@@ -305,7 +305,7 @@ Module modOLAddIn
 
             sZeitVon = objNew.Start.Hour.ToString().PadLeft(2, "0") & objNew.Start.Minute.ToString().PadLeft(2, "0")
             sZeitBis = objNew.End.Hour.ToString().PadLeft(2, "0") & objNew.End.Minute.ToString().PadLeft(2, "0")
-            strRecurrPattern = "01233456"
+            strRecurrPattern = "0123456"
 
             strPatternNoEnddate = "0"
         End If
@@ -380,7 +380,7 @@ Module modOLAddIn
             Catch : End Try
             ListNumbersWindow = Nothing
             ListNumbersWindow = New ListNumbersForm
-            myPoint = New System.Drawing.Point(((objInsp.Left + objInsp.Width) / 2) - (ListNumbersWindow.Width / 2), objInsp.Top + 20)
+            myPoint = New System.Drawing.Point((objInsp.Left + (objInsp.Width / 2)) - (ListNumbersWindow.Width / 2), objInsp.Top + 20)
             ListNumbersWindow.Location = myPoint
             CorrectWindowsPosition(ListNumbersWindow)
             Try
@@ -812,6 +812,7 @@ Module modOLAddIn
         myFilename = myFilename & "BACKSTAGE.TXT"
 
         For errorLevel = 1 To 10
+            errCnt = 0
             Try
                 fs = New StreamWriter(myFilename, False, System.Text.Encoding.UTF8)
                 fs.WriteLine(textline)
@@ -1116,11 +1117,11 @@ Module modOLAddIn
 
     Public Sub ServerConfigurationCheck()
         Try
-            Dim myTimer As Double
+            Dim myTimer As System.Diagnostics.Stopwatch
             If SettingsINI.Server.Length = 0 Then
                 DetectServer()
-                myTimer = Microsoft.VisualBasic.Timer
-                Do While SettingsINI.Server.Length = 0 And Microsoft.VisualBasic.Timer - myTimer < 5
+                myTimer = System.Diagnostics.Stopwatch.StartNew()
+                Do While SettingsINI.Server.Length = 0 And myTimer.Elapsed.TotalSeconds < 5
                     System.Windows.Forms.Application.DoEvents()
                     Threading.Thread.Sleep(1)
                 Loop

@@ -181,7 +181,7 @@ Public Class AddInTests
             F.BackStageRunning(False)
         End Try
         Dim item As AppointmentItem = appointment.CurrentItem
-        Assert.Equal("CREATENEWPROFILE,Project review,20261216,20261216,0930,1015,0," & item.EntryID & ",0,01233456,0",
+        Assert.Equal("CREATENEWPROFILE,Project review,20261216,20261216,0930,1015,0," & item.EntryID & ",0,0123456,0",
                      IO.File.ReadAllText(F.BackStageFile).Trim)
         Assert.Equal("BACKSTAGEPROFILECREATED", item.BillingInformation)
         F.UI(Sub() appointment.Close())
