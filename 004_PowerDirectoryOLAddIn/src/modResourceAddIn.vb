@@ -151,8 +151,8 @@ Module modResourceAddIn
 
                 'jetzt Filtern des Schlüssels
                 If intSet = 0 Then
-                    ' This runs before intSet is updated for the current line, so the flag an END
-                    ' line sees lags the set number. intSet starts at 0.
+                    ' This runs before intSet is updated for the current line; the flag is set again
+                    ' once a text line's set number is read. intSet starts at 0.
                     blnResCopy = True
                 Else
                     blnResCopy = False
@@ -163,6 +163,7 @@ Module modResourceAddIn
                     ' "Hello" gives set 0, key 42, text Hello without quotes. A key above 100 or a
                     ' line shorter than six characters throws, and the catch below skips the line.
                     intSet = Val(strBuf.Substring(0, 1))
+                    blnResCopy = (intSet = 0)
 
                     intSpalte = Val(strBuf.Substring(1, 4))
 
