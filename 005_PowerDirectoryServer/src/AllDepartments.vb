@@ -17,10 +17,10 @@ Public Class AllDepartments
         Try
             For Each depX As clsDepartment In arrDepartments
                 If strURL.Contains("/" & depX.Name & "/") = True Then
-                    strURL = strURL.Replace("/" & depX.Name, "")
+                    strURL = strURL.Remove(strURL.IndexOf("/" & depX.Name & "/", StringComparison.Ordinal), depX.Name.Length + 1)
                     Return depX
                 ElseIf strURL.Contains("/" & CStr(depX.ListID) & "/") = True Then
-                    strURL = strURL.Replace("/" & CStr(depX.ListID), "")
+                    strURL = strURL.Remove(strURL.IndexOf("/" & CStr(depX.ListID) & "/", StringComparison.Ordinal), CStr(depX.ListID).Length + 1)
                     Return depX
                 ElseIf strURL.StartsWith(depX.Name & "/") = True Then
                     strURL = strURL.Replace(depX.Name & "/", "")
