@@ -646,7 +646,7 @@ Public Class AllPhoneBooks
                                 columns.Add(strRecordW.Substring(i + 1, strRecordW.Length - i - 2))
                                 Exit For
                             Else
-                                columns.Add(strRecordW.Substring(i + 1, PosSeparator - i))
+                                columns.Add(strRecordW.Substring(i + 1, PosSeparator - i - 1))
                                 i = PosSeparator
                             End If
                         Else
@@ -690,7 +690,7 @@ Public Class AllPhoneBooks
         Dim arrColumns As ArrayList
         Dim fieldlist As New ArrayList
         Dim ExxternalField As String
-        Dim objStreamReader As StreamReader
+        Dim objStreamReader As StreamReader = Nothing
         Dim strRecord As String = ""
         Dim var As Integer
 
@@ -723,6 +723,8 @@ Public Class AllPhoneBooks
                 Next
             End If
         Catch
+        Finally
+            If objStreamReader IsNot Nothing Then objStreamReader.Close()
         End Try
 
         Return fieldlist
@@ -1976,6 +1978,9 @@ Public Class AllPhoneBooks
                                         If strucPhonebook.FieldLatitude.Trim.Length > 0 Then FieldLatitude = CType(strucPhonebook.FieldLatitude.Substring(strucPhonebook.FieldLatitude.Length - 2, 2).Trim, Integer)
                                     Else
                                         arrColumnNames = GetArrayFromSeparatedString(strRecord, Separator)
+                                        For intCol As Integer = 0 To arrColumnNames.Count - 1
+                                            arrColumnNames(intCol) = CStr(arrColumnNames(intCol)).Trim
+                                        Next
                                         ' IndexOf returns -1 for a name that is not in the header,
                                         ' which becomes 0 here, the same value as an unused field.
                                         ' Only the exact header text matches.
