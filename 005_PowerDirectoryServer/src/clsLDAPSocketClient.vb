@@ -28,6 +28,7 @@ Public Class clsLDAPSocketClient
 
     Private isBusy As Boolean
     Private isBusycounter As Integer
+    Private ReadOnly sendLock As New Object
 
     Private streamhasfailed As Boolean = False
     Private streamhasfailedcounter As Integer
@@ -153,8 +154,10 @@ Public Class clsLDAPSocketClient
 
             Try
                 ' A missing stream makes this throw, which is caught and logged as a failed write.
-                WebConnect.Write(sendbytes, 0, sendbytes.Length)
-                WebConnect.Flush()
+                SyncLock sendLock
+                    WebConnect.Write(sendbytes, 0, sendbytes.Length)
+                    WebConnect.Flush()
+                End SyncLock
             Catch
                 log_add("TCP", "LDAP Stream write failed")
             End Try
