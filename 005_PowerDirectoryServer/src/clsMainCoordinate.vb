@@ -173,6 +173,7 @@ Public Class clsMainCoordinate
                 End If
             Next
         Catch ex As Exception
+            log_add("MAPS", "Maps: Exception in FillCoordinates3, remaining contacts not calculated =" + ex.Message)
         End Try
 
     End Sub
