@@ -189,6 +189,7 @@ Partial Public Class clsTSAPI
                 modApplication.log_add("TSAPI", "Alpha Tag request: SetDirectoryName exception " & ex.Message & ex.StackTrace)
             Catch
             End Try
+            Return returnvalue
         End Try
         Try
             ret_t = cstaEscapeService(ACShandle, InvokeID, tempdata)
@@ -268,6 +269,7 @@ Partial Public Class clsTSAPI
             ' statement. Errors from the open, the timer or the thread calls never reach the
             ' caller.
             On Error Resume Next
+            Err.Clear()
             ret_t = acsOpenStream(dwACSHandle, InvokeIDType, InvokeID, Streamtype, strServerNameFulltemp, strUserName, strPassword, strTsapiAppname, level, strTsapiVersion, sendQSize, sendExtraBufs, recvQsize, recvExtraBufs, 0)
             ' On -3, the stream recorded for the same computer, compared case-insensitively, is
             ' aborted, and the open is tried once more. Only the first matching entry is aborted.
@@ -282,9 +284,10 @@ Partial Public Class clsTSAPI
                         Exit For
                     End If
                 Next
+                Err.Clear()
                 ret_t = acsOpenStream(dwACSHandle, InvokeIDType, InvokeID, Streamtype, strServerNameFulltemp, strUserName, strPassword, strTsapiAppname, level, strTsapiVersion, sendQSize, sendExtraBufs, recvQsize, recvExtraBufs, 0)
             End If
-            If ret_t < 0 Then
+            If ret_t < 0 Or Err.Number <> 0 Then
                 modApplication.log_add("TSAPI", "acsOpensStream failed on " & strServerNameFull & ", return=" & ret_t)
             Else
                 ' MonitorRetryPeriod is scaled by 1000, so a period of 30 gives an interval of
