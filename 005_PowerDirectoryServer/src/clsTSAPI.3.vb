@@ -744,15 +744,9 @@ Partial Public Class clsTSAPI
                                                     strCallEstData.strDevice = strCallerLineTrim
 
 
-                                                    ' The SNAPSHOTCONFIRM text is built only for the
-                                                    ' first entry. For later entries, strBufferPrivate
-                                                    ' still holds the text built on the previous pass
-                                                    ' when it is logged and sent.
-                                                    If indexCall = 0 Then
-
-                                                        strBufferPrivate = "SNAPSHOTCONFIRM," & strCallerLineTrim & "$$" & strCallEstData.strComputer & "," & strCallerLinelong & "," & strCallEstData.strCallState & ",0," & strCallEstData.strKey & ",0," & intSnapCallState & ",,"
-
-                                                    End If
+                                                    ' The SNAPSHOTCONFIRM text is built for every
+                                                    ' entry, with that entry's key and call ID.
+                                                    strBufferPrivate = "SNAPSHOTCONFIRM," & strCallerLineTrim & "$$" & strCallEstData.strComputer & "," & strCallerLinelong & "," & strCallEstData.strCallState & ",0," & strCallEstData.strKey & ",0," & intSnapCallState & ",,"
 
                                                     log_add("TSAPI", strBufferPrivate)
                                                     TestCallback(dwACSHandle, strBufferPrivate, strCallEstData, objDevice)
@@ -794,15 +788,14 @@ Partial Public Class clsTSAPI
 
 
                                         ' This also covers case 0 and the empty 21-offset case.
-                                        ' line_no here is the class-level value left by earlier
-                                        ' processing, not an index computed for this snapshot.
+                                        ' The idle state is reported on the first line's key, 27.
                                         If inject_snapstart = 0 Then
 
                                             strCallEstData.strDevice = strCallerLineTrim
                                             ' strCallerLinelong is never assigned in this method,
                                             ' so the caller field of every message that uses it is
                                             ' empty.
-                                            strBufferPrivate = "SNAPSHOTCONFIRM," & strCallerLineTrim & "$$" & strCallEstData.strComputer & "," & strCallerLinelong & "," & strCallEstData.strCallState & ",0," & line_no + 27 & ",0," & intSnapCallState & ",,"
+                                            strBufferPrivate = "SNAPSHOTCONFIRM," & strCallerLineTrim & "$$" & strCallEstData.strComputer & "," & strCallerLinelong & "," & strCallEstData.strCallState & ",0," & 27 & ",0," & intSnapCallState & ",,"
                                             log_add("TSAPI", strBufferPrivate)
                                             'send monitor state
                                             TestCallback(dwACSHandle, strBufferPrivate, strCallEstData, objDevice)
@@ -815,7 +808,7 @@ Partial Public Class clsTSAPI
                                             strCallEstData.strMessageType = "EVSTATUPD"
                                             strCallEstData.boolSolicitedEvent = False
 
-                                            strBufferPrivate = "EVSTATUPD," & strCallerLineTrim & "$$" & strCallEstData.strComputer & "," & strCallerLinelong & "," & strCallEstData.strCallState & ",0," & line_no + 27 & ",0," & intSnapCallState & ",,"
+                                            strBufferPrivate = "EVSTATUPD," & strCallerLineTrim & "$$" & strCallEstData.strComputer & "," & strCallerLinelong & "," & strCallEstData.strCallState & ",0," & 27 & ",0," & intSnapCallState & ",,"
 
                                             TestCallback(dwACSHandle, strBufferPrivate, strCallEstData, objDevice)
                                             objDevice.isCallStateValid = True
@@ -1314,7 +1307,7 @@ Partial Public Class clsTSAPI
 
                                         Try
 
-                                            If line_no > 2 Then
+                                            If line_no > UBound(objDevice.PhoneStates) Then
                                                 For line_no = 0 To UBound(objDevice.PhoneStates)
 
                                                     If objDevice.PhoneStates(line_no).CallID = 0 Then
@@ -1409,7 +1402,7 @@ Partial Public Class clsTSAPI
 
                                             objDevice.PhoneStates(line_no).ConnectionState = 4
 
-                                            objDevice.PhoneStates(line_no).strCallState = strCallEstData.strCallState
+                                            objDevice.PhoneStates(line_no).strCallState = "11"
 
                                             ' This records the call ID of the last held call for
                                             ' use outside this method.
@@ -1443,7 +1436,7 @@ Partial Public Class clsTSAPI
 
                                             objDevice.PhoneStates(line_no).ButtonState = 1
                                             objDevice.PhoneStates(line_no).ConnectionState = 3
-                                            objDevice.PhoneStates(line_no).strCallState = strCallEstData.strCallState
+                                            objDevice.PhoneStates(line_no).strCallState = "9"
                                             activeLine = line_no
 
                                             strCallEstData.strDevice = strCallerLine
@@ -1831,40 +1824,43 @@ Partial Public Class clsTSAPI
 
                                                 receive_call_id = clsGeneral.string2dec(clsGeneral.Mirror(Mid(eventbuf, 85, 4)))
 
-                                                ' If the call ID at 85 is on no line, the Try below
-                                                ' swallows the index error, but the message still
-                                                ' goes out with key UBound + 28.
+                                                ' If the call ID at 85 is on no line, no cleared
+                                                ' message is sent for it.
                                                 For line_no = 0 To UBound(objDevice.PhoneStates)
                                                     If objDevice.PhoneStates(line_no).CallID = receive_call_id Then
                                                         Exit For
                                                     End If
                                                 Next
 
-                                                Try
-                                                    objDevice.PhoneStates(line_no).ButtonState = 0
-                                                    objDevice.PhoneStates(line_no).ConnectionState = 0
-                                                    objDevice.PhoneStates(line_no).IamTheCaller = 0
-                                                    objDevice.PhoneStates(line_no).CallID = 0
-                                                    objDevice.PhoneStates(line_no).strCallState = "0"
-                                                Catch
+                                                If line_no <= UBound(objDevice.PhoneStates) Then
 
-                                                End Try
+                                                    Try
+                                                        objDevice.PhoneStates(line_no).ButtonState = 0
+                                                        objDevice.PhoneStates(line_no).ConnectionState = 0
+                                                        objDevice.PhoneStates(line_no).IamTheCaller = 0
+                                                        objDevice.PhoneStates(line_no).CallID = 0
+                                                        objDevice.PhoneStates(line_no).strCallState = "0"
+                                                    Catch
 
-                                                strCallEstData.strDevice = strCallerLine
-                                                strCallEstData.strCaller = ""
-                                                strCallEstData.strCallState = "1"
-                                                strCallEstData.strCallSubState = "0"
+                                                    End Try
 
-                                                strCallEstData.strKey = 27 + line_no
-                                                strCallEstData.strCallID = CType(receive_call_id, String)
-                                                strCallEstData.strCallerLong = ""
-                                                strCallEstData.strLastRedirection = ""
+                                                    strCallEstData.strDevice = strCallerLine
+                                                    strCallEstData.strCaller = ""
+                                                    strCallEstData.strCallState = "1"
+                                                    strCallEstData.strCallSubState = "0"
 
-                                                strBufferPrivate = "EVSTATUPD," & strCallerLine & "$$" & strCallEstData.strComputer & ",,1,0," & line_no + 27 & ",0," & receive_call_id & ",,"
+                                                    strCallEstData.strKey = 27 + line_no
+                                                    strCallEstData.strCallID = CType(receive_call_id, String)
+                                                    strCallEstData.strCallerLong = ""
+                                                    strCallEstData.strLastRedirection = ""
 
-                                                TestCallback(dwACSHandle, strBufferPrivate, strCallEstData, objDevice)
+                                                    strBufferPrivate = "EVSTATUPD," & strCallerLine & "$$" & strCallEstData.strComputer & ",,1,0," & line_no + 27 & ",0," & receive_call_id & ",,"
 
-                                                objDevice.PhoneStates(line_no).strCallState = strCallEstData.strCallState
+                                                    TestCallback(dwACSHandle, strBufferPrivate, strCallEstData, objDevice)
+
+                                                    objDevice.PhoneStates(line_no).strCallState = strCallEstData.strCallState
+
+                                                End If
 
                                                 strCallerLine = clsGeneral.Mytrim(Mid(eventbuf, 89, DONOTDISTURBCONFEVENT))
 
@@ -1884,25 +1880,25 @@ Partial Public Class clsTSAPI
                                                 strCallEstData.strCallState = "9"
                                                 strCallEstData.strCallSubState = "0"
 
-                                                strCallEstData.strKey = 27 + line_no
+                                                strCallEstData.strKey = 27 + activeLine
                                                 strCallEstData.strCallID = CType(receive_call_id, String)
                                                 strCallEstData.strCallerLong = ""
                                                 strCallEstData.strLastRedirection = ""
 
-                                                strBufferPrivate = "EVSTATUPD," & strCallerLine & "$$" & strCallEstData.strComputer & ",,9,0," & line_no + 27 & ",0," & receive_call_id & ",,"
+                                                strBufferPrivate = "EVSTATUPD," & strCallerLine & "$$" & strCallEstData.strComputer & ",,9,0," & activeLine + 27 & ",0," & receive_call_id & ",,"
 
                                                 TestCallback(dwACSHandle, strBufferPrivate, strCallEstData, objDevice)
 
-                                                objDevice.PhoneStates(line_no).strCallState = strCallEstData.strCallState
+                                                objDevice.PhoneStates(activeLine).strCallState = strCallEstData.strCallState
 
 
                                             Else
 
                                                 If line_no > 2 Then
 
-                                                    ' The bytes at 89 are decoded as a number here,
-                                                    ' unlike the trimmed text used in the branch above.
-                                                    strCallerLine = CType(clsGeneral.string2dec(clsGeneral.Mirror(Mid(eventbuf, 89, DONOTDISTURBCONFEVENT))), String)
+                                                    ' The device at 89 is read as trimmed text, as in
+                                                    ' the branch above.
+                                                    strCallerLine = clsGeneral.Mytrim(Mid(eventbuf, 89, DONOTDISTURBCONFEVENT))
 
                                                     receive_call_id = clsGeneral.string2dec(clsGeneral.Mirror(Mid(eventbuf, 85, 4)))
 
