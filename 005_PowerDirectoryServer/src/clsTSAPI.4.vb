@@ -354,17 +354,17 @@ Partial Public Class clsTSAPI
     Public Sub WaitForResponse(ByVal mywaitInvokeID As Long, Optional ByVal waitSeconds As Integer = 5)
         waitInvokeIDOK = False
         waitInvokeID = mywaitInvokeID
-        Dim mystartsec As Double = Timer
+        Dim mywatch As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
         log_add("TSAPI", ServerName & " WaitForResponse started for " & waitInvokeID & "(waitInvokeIDOK=" & waitInvokeIDOK & ")")
         ' The loop polls every 5 ms. Nothing in it sets waitInvokeIDOK, so it ends early only if
         ' another thread sets the flag; otherwise the caller is blocked for waitSeconds.
-        While Not waitInvokeIDOK And Timer - mystartsec < waitSeconds
+        While Not waitInvokeIDOK And mywatch.Elapsed.TotalSeconds < waitSeconds
             Threading.Thread.Sleep(5)
         End While
         If Not waitInvokeIDOK Then
             log_add("TSAPI", ServerName & " WaitforResponse time exceeded " & waitSeconds)
         Else
-            log_add("TSAPI", ServerName & " WaitForResponse ended OK,  receivedID=" & waitInvokeID & "(waitInvokeIDOK=" & waitInvokeIDOK & " after " & Timer - mystartsec & " sec )")
+            log_add("TSAPI", ServerName & " WaitForResponse ended OK,  receivedID=" & waitInvokeID & "(waitInvokeIDOK=" & waitInvokeIDOK & " after " & mywatch.Elapsed.TotalSeconds & " sec )")
         End If
         ' The flag is left True on return, whether or not the response came.
         waitInvokeIDOK = True
