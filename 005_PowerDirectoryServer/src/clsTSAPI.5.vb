@@ -270,8 +270,12 @@ Partial Public Class clsTSAPI
                 Me.colMonXTable.Remove(n)
             Next
             start_MonitorAll(Me.ServerName)
-        Catch
+        Catch ex As Exception
+            Try
+                log_add("TSAPI", Me.ServerName & " startallmonitors Exception: " & ex.Message & " " & ex.StackTrace)
+            Catch
 
+            End Try
         End Try
     End Sub
     ''' <summary>
