@@ -135,8 +135,8 @@ Partial Public Class clsTSAPI
     ''' handle. The four queue sizes are Short to match sendQSize, sendExtraBufs, recvQsize and
     ''' recvExtraBufs.
     ''' </summary>
-    Declare Function acsOpenStream Lib "csta32.dll" (ByRef ACShandle_t As Integer, ByVal InvokeIDType_t As Integer, ByVal InvokeID_t As Integer, ByVal StreamType_t As Integer, ByVal ServerID_t As String, ByVal LoginID_t As String, ByVal Passwd_t As String, ByVal Appname_t As String, ByVal Level_t As Integer, ByVal Version_t As String, ByVal sendQSize_t As Short, ByVal sendExtraBufs_t As Short, ByVal recvQSize_t As Short, ByVal recvExtraBufs_t As Short, ByVal privatedata_t As Long) As Integer
-    Declare Function acsAbortStream Lib "csta32.dll" (ByVal ACShandle_t As Integer, ByVal privatedatavar As Long) As Integer
+    Declare Function acsOpenStream Lib "csta32.dll" (ByRef ACShandle_t As Integer, ByVal InvokeIDType_t As Integer, ByVal InvokeID_t As Integer, ByVal StreamType_t As Integer, ByVal ServerID_t As String, ByVal LoginID_t As String, ByVal Passwd_t As String, ByVal Appname_t As String, ByVal Level_t As Integer, ByVal Version_t As String, ByVal sendQSize_t As Short, ByVal sendExtraBufs_t As Short, ByVal recvQSize_t As Short, ByVal recvExtraBufs_t As Short, ByVal privatedata_t As IntPtr) As Integer
+    Declare Function acsAbortStream Lib "csta32.dll" (ByVal ACShandle_t As Integer, ByVal privatedatavar As IntPtr) As Integer
     Declare Function acsCloseStream Lib "csta32.dll" (ByVal ACShandle_t As Integer, ByVal InvokeID_t As Integer, ByVal privatedatavar As Long) As Integer
 
     Declare Function cstaMakeCall Lib "csta32.dll" (ByVal ACShandle_t As Integer, ByVal InvokeID_t As Integer, ByVal calling_t As String, ByVal called_t As String, ByVal privatedatavar As String) As Integer
@@ -162,10 +162,10 @@ Partial Public Class clsTSAPI
     ''' </summary>
     Declare Function acsGetEventPoll Lib "csta32.dll" (ByVal ACShandle_t As Integer, ByVal eventbuf_t As String, ByRef eventbufsize_t As Short, ByVal privatedatavar As String, ByRef numevents_t As Short) As Integer
 
-    Declare Function cstaMonitorDevice Lib "csta32.dll" (ByVal ACShandle_t As Integer, ByVal InvokeID_t As Integer, ByVal device_t As String, ByVal filter_t As String, ByVal privatedatavar As Long) As Integer
+    Declare Function cstaMonitorDevice Lib "csta32.dll" (ByVal ACShandle_t As Integer, ByVal InvokeID_t As Integer, ByVal device_t As String, ByVal filter_t As String, ByVal privatedatavar As IntPtr) As Integer
     ''' <summary>
     ''' Same native entry point as cstaMonitorDevice, declared a second time so the private data can
-    ''' be passed as a String instead of a Long. Pick the name that matches the private-data form
+    ''' be passed as a String instead of an IntPtr. Pick the name that matches the private-data form
     ''' being sent.
     ''' </summary>
     Declare Function cstaMonitorDevicePrivate Lib "csta32.dll" Alias "cstaMonitorDevice" (ByVal ACShandle_t As Integer, ByVal InvokeID_t As Integer, ByVal device_t As String, ByVal filter_t As String, ByVal privatedatavar As String) As Integer
