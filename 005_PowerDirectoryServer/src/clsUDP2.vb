@@ -58,6 +58,7 @@ Public Class clsUDP2
                 If thdUdpClient.ThreadState = Threading.ThreadState.Running Or thdUdpClient.ThreadState = Threading.ThreadState.Background = True Or thdUdpClient.ThreadState = Threading.ThreadState.WaitSleepJoin = True Then
 
                 Else
+                    thdUdpClient = New Threading.Thread(AddressOf GetUDPData)
                     thdUdpClient.Start()
                 End If
             Else
@@ -96,6 +97,7 @@ Public Class clsUDP2
                 If thdUdpClient.ThreadState = Threading.ThreadState.Running Or thdUdpClient.ThreadState = Threading.ThreadState.Background = True Or thdUdpClient.ThreadState = Threading.ThreadState.WaitSleepJoin = True Then
 
                 Else
+                    thdUdpClient = New Threading.Thread(AddressOf GetUDPData)
                     thdUdpClient.Start()
                 End If
             Else
@@ -113,6 +115,12 @@ Public Class clsUDP2
     ''' </summary>
     Public Function UDP_Listen(ByVal Port As Integer) As Boolean
         Try
+            If UDP_Client Is Nothing = False Then
+                UDP_Client.Close()
+            End If
+            If thdUdp Is Nothing = False Then
+                thdUdp.Abort()
+            End If
             UDP_Client = New UdpClient(Port)
 
 
@@ -253,9 +261,12 @@ Public Class clsUDP2
         Dim value As Byte() = encoding.GetBytes(str)
         Dim md5Crypto As New System.Security.Cryptography.MD5CryptoServiceProvider()
         Dim hash As Byte() = md5Crypto.ComputeHash(value)
-        ' With ISO-8859-1, each of the 16 hash bytes becomes one character, giving a
-        ' 16-character string.
-        Return encoding.GetString(hash)
+        ' With a single-byte encoding such as ISO-8859-1, each of the 16 hash bytes becomes one
+        ' character, giving a 16-character string; other encodings fall back to ISO-8859-1.
+        If encoding.IsSingleByte Then
+            Return encoding.GetString(hash)
+        End If
+        Return System.Text.Encoding.GetEncoding("iso-8859-1").GetString(hash)
     End Function
 
 End Class
