@@ -78,7 +78,8 @@ Public Class HTTPSession
                 log_add("TCP", "HTTP: Process duration= " & Timer - oldtimer)
             Catch ex As Exception
                 ' The exception is caught here so the loop keeps accepting connections.
-                If clientSocket IsNot Nothing AndAlso clientSocket.Connected Then clientSocket.Close()
+                If WebClient IsNot Nothing AndAlso WebClient.clientSocket IsNot Nothing Then WebClient.clientSocket.Close()
+                log_add("TCP", "HTTP: request processing failed  :" & ex.Message)
             End Try
         Loop
     End Sub
