@@ -213,6 +213,7 @@ Partial Public Module modApplication
             strURL = strURL.Trim.ToUpper
             If strURL.Length = 0 Then Return Nothing
             strURL = strURL.Replace("HTTP://", "")
+            strURL = strURL.Replace("HTTPS://", "")
             domainName = Split(strURL, "/")
             strURL = domainName(0).ToUpper
 
@@ -378,10 +379,13 @@ Partial Public Module modApplication
                 oSIPProxy.strIPMyselfServer = SettingsBS.SIPMyRegistrar
                 oSIPProxy.strPortMyselfServer = "4444"
             Catch myEx1 As Exception
+                log_add("SIP", "SIP proxy configuration failed: " & myEx1.Message)
+                Exit Sub
             End Try
             oSIPProxy.DumpRead()
             oSIPProxy.Start()
         Catch myEx As Exception
+            log_add("SIP", "SIP proxy start failed: " & myEx.Message)
         End Try
     End Sub
 
@@ -540,8 +544,8 @@ Partial Public Module modApplication
 
 
         Try
-            Dim dbTimer As Double = Timer
-            Do While Timer - dbTimer < 0.2
+            Dim swTimer As System.Diagnostics.Stopwatch = System.Diagnostics.Stopwatch.StartNew()
+            Do While swTimer.Elapsed.TotalSeconds < 0.2
                 System.Threading.Thread.Sleep(10)
             Loop
         Catch
