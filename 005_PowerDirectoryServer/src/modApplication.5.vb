@@ -122,7 +122,7 @@ Partial Public Module modApplication
                                                         objField = Nothing
                                                         objField = objAddressEntry.Fields(974454815) 'CDOCompanyname
                                                         strCompany = objField.Value
-                                                        strCompany = strEmail.Replace(",", " ")
+                                                        strCompany = strCompany.Replace(",", " ")
                                                     Catch
                                                     End Try
 
@@ -229,7 +229,7 @@ Partial Public Module modApplication
 
 
                                                     strStep = "Part 9"
-                                                    If objPhoneBookEntry.Name.Length > 0 Then
+                                                    If objPhoneBookEntry.Name.Length > 0 AndAlso Not Object.Equals(objPhoneBookEntry.PhoneBookGUID, gOLPhonebookWork.GUID) Then
 
                                                         objPhoneBookEntry.PhoneBookGUID = gOLPhonebookWork.GUID
                                                         objPhoneBookEntry.DataWebSource = gOLPhonebookWork.Name
@@ -494,7 +494,7 @@ Partial Public Module modApplication
                                                     Catch
                                                     End Try
                                                     objPhoneBookEntry.ID = strID & "H"
-                                                    objPhoneBookEntry.DataSource = AllPhoneBooks.enumDataSource.OutlookAdressList
+                                                    objPhoneBookEntry.DataSource = AllPhoneBooks.enumDataSource.DavidContacts
                                                     objPhoneBookEntry.PhoneBookGUID = gOLPhonebookWork.GUID
                                                     objPhoneBookEntry.DataWebSource = gOLPhonebookWork.Name
                                                     gOLPhonebookWork.Data.Add(objPhoneBookEntry)
@@ -518,7 +518,7 @@ Partial Public Module modApplication
                                                     Catch
                                                     End Try
                                                     objPhoneBookEntry.ID = strID & "B"
-                                                    objPhoneBookEntry.DataSource = AllPhoneBooks.enumDataSource.OutlookAdressList
+                                                    objPhoneBookEntry.DataSource = AllPhoneBooks.enumDataSource.DavidContacts
                                                     objPhoneBookEntry.PhoneBookGUID = gOLPhonebookWork.GUID
                                                     objPhoneBookEntry.DataWebSource = gOLPhonebookWork.Name
                                                     gOLPhonebookWork.Data.Add(objPhoneBookEntry)
@@ -543,7 +543,7 @@ Partial Public Module modApplication
                                                     Catch
                                                     End Try
                                                     objPhoneBookEntry.ID = strID & "M"
-                                                    objPhoneBookEntry.DataSource = AllPhoneBooks.enumDataSource.OutlookAdressList
+                                                    objPhoneBookEntry.DataSource = AllPhoneBooks.enumDataSource.DavidContacts
                                                     objPhoneBookEntry.PhoneBookGUID = gOLPhonebookWork.GUID
                                                     objPhoneBookEntry.DataWebSource = gOLPhonebookWork.Name
                                                     gOLPhonebookWork.Data.Add(objPhoneBookEntry)
@@ -1612,7 +1612,7 @@ Partial Public Module modApplication
 
                     Try
                         objOdbcConn.Open()
-                    Catch ex As SqlException
+                    Catch ex As OdbcException
                         log_add("FILE", "ODBC-connection to " & gOLPhonebookWork.ODBCName & " failed: " & ex.Message)
                     End Try
 
@@ -1738,7 +1738,7 @@ Partial Public Module modApplication
                                         End If
                                         objPhoneBookEntry.ID = objPhoneBookEntry.ID & objPhoneBookEntry.AttributeChar
 
-                                        objPhoneBookEntry.DataSource = AllPhoneBooks.enumDataSource.SQL
+                                        objPhoneBookEntry.DataSource = AllPhoneBooks.enumDataSource.ODBC
                                         objPhoneBookEntry.PhoneBookGUID = gOLPhonebookWork.GUID
                                         objPhoneBookEntry.DataWebSource = gOLPhonebookWork.Name
                                     Catch
@@ -1964,7 +1964,7 @@ Partial Public Module modApplication
                                                             End If
                                                         Catch
                                                         End Try
-                                                        objPhoneBookEntry.ID = objPhoneBookEntry.ID & objPhoneBookEntry.AttributeChar
+                                                        objPhoneBookEntry.ID = strDisplayName & objPhoneBookEntry.AttributeChar
 
                                                         objPhoneBookEntry.DataSource = AllPhoneBooks.enumDataSource.MSExchange
                                                         objPhoneBookEntry.PhoneBookGUID = gOLPhonebookWork.GUID
@@ -2024,11 +2024,12 @@ Partial Public Module modApplication
 
                                 Dim AddressBook As Microsoft.Exchange.WebServices.Data.FindItemsResults(Of Microsoft.Exchange.WebServices.Data.Item) = EWS.FindItems(New Microsoft.Exchange.WebServices.Data.FolderId(gOLPhonebookWork.MSExchangeFolderID), view)
 
-                                ' The loop itself converts each item to Contact, outside the
-                                ' inner Try. An item of another type in the folder throws
-                                ' there and ends the whole Exchange load in the outer catch.
-                                For Each objEWSContact As Microsoft.Exchange.WebServices.Data.Contact In AddressBook.Items
+                                ' Each item is converted to Contact inside the inner Try. An
+                                ' item of another type in the folder throws there and is
+                                ' skipped.
+                                For Each objEWSItem As Microsoft.Exchange.WebServices.Data.Item In AddressBook.Items
                                     Try
+                                        Dim objEWSContact As Microsoft.Exchange.WebServices.Data.Contact = DirectCast(objEWSItem, Microsoft.Exchange.WebServices.Data.Contact)
                                         strDisplayName = ""
                                         strMailAddress = ""
                                         strSourceText = ""
@@ -2129,7 +2130,7 @@ Partial Public Module modApplication
                                                 objPhoneBookEntry.Address = strSourceText
                                                 objPhoneBookEntry.Company = strCompanyName
                                                 Try
-                                                    If objPhoneBookEntry.Attribute = AllPhoneBooks.enumAttribute.Undefined Then
+                                                    If objPhoneBookEntry.Number.Length > 0 Then
                                                         If objPhoneBookEntry.Number.Length <= intMaxDigitInternalNumber Then
                                                             objPhoneBookEntry.Attribute = AllPhoneBooks.enumAttribute.Intern
                                                         End If
@@ -2137,7 +2138,7 @@ Partial Public Module modApplication
                                                 Catch
                                                 End Try
 
-                                                objPhoneBookEntry.ID = objPhoneBookEntry.ID & objPhoneBookEntry.AttributeChar
+                                                objPhoneBookEntry.ID = strDisplayName & objPhoneBookEntry.AttributeChar
 
                                                 objPhoneBookEntry.DataSource = AllPhoneBooks.enumDataSource.MSExchange
                                                 objPhoneBookEntry.PhoneBookGUID = gOLPhonebookWork.GUID
@@ -2282,7 +2283,7 @@ Partial Public Module modApplication
                                             End If
                                         Catch
                                         End Try
-                                        objPhoneBookEntry.ID = objPhoneBookEntry.ID & objPhoneBookEntry.AttributeChar
+                                        objPhoneBookEntry.ID = strDisplayName & objPhoneBookEntry.AttributeChar
 
                                         objPhoneBookEntry.DataSource = AllPhoneBooks.enumDataSource.Google
                                         objPhoneBookEntry.PhoneBookGUID = gOLPhonebookWork.GUID

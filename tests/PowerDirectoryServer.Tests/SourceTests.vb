@@ -97,7 +97,7 @@ Public Class SourceTests
         WriteData("AddressLists\Other.csv", header & "Eve,E1,,030999,," & vbLf)
         Dim b As AllPhoneBooks.strucPhonebook = Nothing
         Dim entries As List(Of String) = Load(AllPhoneBooks.enumDataSource.OutlookAdressList, "_OutlookFolderName=Global", b)
-        Assert.Equal({"Doe  John|030111|Home|X17H", "Doe  John|1234|Intern|X17B", "Doe  John|0170222|Mobile|X17M"}, entries.Distinct())
+        Assert.Equal({"Doe  John|030111|Home|X17H", "Doe  John|1234|Intern|X17B", "Doe  John|0170222|Mobile|X17M"}, entries)
         Assert.Equal("jd@example.org", Entry(b, "1234").Email)
         Assert.Equal("PBX1", Entry(b, "1234").Server)
     End Sub
@@ -132,7 +132,7 @@ Public Class SourceTests
             "urn:schemas:contacts:telephoneNumber,urn:schemas:contacts:telephonenumber2,urn:schemas:contacts:mobile,urn:schemas:contacts:homePhone,urn:schemas:contacts:homephone2" & vbLf &
             """Hill, Ann"",""""""Ann"""" <ann@example.org>"",""Main St 1" & vbCrLf & "Berlin"",Hill AG,030777,,0170777,4567," & vbLf)
         Dim b As AllPhoneBooks.strucPhonebook = Nothing
-        Assert.Equal({"Hill  Ann|030777|Business|B", "Hill  Ann|0170777|Mobile|M", "Hill  Ann|4567|Intern|"},
+        Assert.Equal({"Hill  Ann|030777|Business|Hill  AnnB", "Hill  Ann|0170777|Mobile|Hill  AnnM", "Hill  Ann|4567|Intern|Hill  Ann"},
                      Load(AllPhoneBooks.enumDataSource.MSExchange, "_MSExchangeServer=127.0.0.1" & vbLf & "_MSExchangeUser=corp\jdoe" & vbLf & "_MSExchangeFolder=Contacts", b))
         Dim e As AllPhoneBooks.strucPhonebookData = Entry(b, "030777")
         Assert.Equal("Ann <ann@example.org>", e.Email)
@@ -151,7 +151,7 @@ Public Class SourceTests
         Dim folder As String = WriteData("EWS\Contacts.csv",
             "DisplayName,CompanyName,EmailAddress1,Business.Street,Business.PostalCode,Business.City,BusinessPhone,BusinessPhone2,HomePhone,HomePhone2,MobilePhone" & vbLf &
             """Ivo, Lang"",""Lang, GmbH"",ivo@example.org,Main St 2,10115,Berlin,030888,,2222,,0170888" & vbLf)
-        Assert.Equal({"Ivo  Lang|030888|Business|B", "Ivo  Lang|2222|Home|H", "Ivo  Lang|0170888|Mobile|M"},
+        Assert.Equal({"Ivo  Lang|030888|Business|Ivo  LangB", "Ivo  Lang|2222|Intern|Ivo  Lang", "Ivo  Lang|0170888|Mobile|Ivo  LangM"},
                      Load(AllPhoneBooks.enumDataSource.MSExchange, "_MSExchangeMethod=1" & vbLf & "_MSExchangeServer=127.0.0.1" & vbLf &
                           "_MSExchangeUser=corp\jdoe" & vbLf & "_MSExchangeFolderID=" & folder, b))
         Dim e As AllPhoneBooks.strucPhonebookData = Entry(b, "2222")
@@ -165,7 +165,7 @@ Public Class SourceTests
         WriteData("GoogleContacts\kim@example.org.csv", "Title,Email,PostalAddress,home,mobile,work" & vbLf &
                   "Kim Park,kim@example.org,""Road 3" & vbLf & "Seoul"",030999,0170999,3333" & vbLf)
         Dim b As AllPhoneBooks.strucPhonebook = Nothing
-        Assert.Equal({"Kim Park|030999|Home|H", "Kim Park|0170999|Mobile|M", "Kim Park|3333|Intern|"},
+        Assert.Equal({"Kim Park|030999|Home|Kim ParkH", "Kim Park|0170999|Mobile|Kim ParkM", "Kim Park|3333|Intern|Kim Park"},
                      Load(AllPhoneBooks.enumDataSource.Google, "_GoogleUser=kim@example.org" & vbLf & "_GooglePW=pw", b))
         Assert.Equal("Road 3 Seoul", Entry(b, "3333").Address)
     End Sub
