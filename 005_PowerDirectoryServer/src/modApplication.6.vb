@@ -96,7 +96,8 @@ Partial Public Module modApplication
                 CountMinute = 0
                 Try
                     Books.ReloadAllPhonebooks(False)
-                Catch
+                Catch ex As Exception
+                    log_add("FILE", "Autorefresh of phonebooks failed: " & ex.Message)
                 End Try
 
 
@@ -384,7 +385,8 @@ Partial Public Module modApplication
 
                     item = New clsStrucDevice
                     item.Device = itemUserDevice.Device
-                    item.TSAPIComputer = SettingsBS.PBXServer
+                    item.TSAPIComputer = clsGeneral.OnlyServer(SettingsBS.PBXServer)
+                    item.TSAPIComputerFull = SettingsBS.PBXServer
 
                     Try
                         ' A device listed twice makes Add throw on the duplicate key. The
