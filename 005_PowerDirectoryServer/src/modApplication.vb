@@ -297,6 +297,8 @@ Partial Public Module modApplication
 
         Catch
             'do nothing
+        Finally
+            If objreg IsNot Nothing Then objreg.Close()
         End Try
         ' The result is True only for the value "1". A missing key leaves objreg as Nothing, the
         ' exception is caught, and the result is False.
@@ -625,7 +627,7 @@ Partial Public Module modApplication
             Dim strurl As String
 
 
-            If strProxy.StartsWith("http://", System.StringComparison.OrdinalIgnoreCase) Then
+            If strProxy.StartsWith("http://", System.StringComparison.OrdinalIgnoreCase) OrElse strProxy.StartsWith("https://", System.StringComparison.OrdinalIgnoreCase) Then
 
                 strurl = strProxy
             Else
