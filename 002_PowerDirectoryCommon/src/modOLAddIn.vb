@@ -248,11 +248,11 @@ Friend Module modOLAddIn
                 Case PDCommon.enumDialMethod.TEL
                     Dim myWebclient As New WebClient
                     Dim myURL As String = "tel://" & myNumber
-                    Dim mystream As Byte() = myWebclient.DownloadData(myURL)
+                    System.Diagnostics.Process.Start(myURL)
                 Case PDCommon.enumDialMethod.WTAI
                     Dim myWebclient As New WebClient
                     Dim myURL As String = "wtai://" & myNumber
-                    Dim mystream As Byte() = myWebclient.DownloadData(myURL)
+                    System.Diagnostics.Process.Start(myURL)
                 Case PDCommon.enumDialMethod.TAPI
                     TAPIDialAssisted(myNumber)
                 Case PDCommon.enumDialMethod.REMOTEDIAL
@@ -363,6 +363,7 @@ Friend Module modOLAddIn
         If myBSFile.EndsWith("\") = False Then myBSFile += "\"
         myBSFile += "BACKSTAGE.TXT"
         For retry = 1 To 10
+            counter = 0
             Try
                 Dim objStream As StreamWriter
                 objStream = New StreamWriter(myBSFile, False, System.Text.Encoding.UTF8)
@@ -569,8 +570,8 @@ Friend Module modOLAddIn
         Try
             If SettingsINI.Server.Length = 0 Then
                 DetectServer()
-                Dim s = VB.DateAndTime.Timer
-                While SettingsINI.Server.Length = 0 And VB.DateAndTime.Timer() - s < 5
+                Dim s = System.Diagnostics.Stopwatch.StartNew()
+                While SettingsINI.Server.Length = 0 And s.Elapsed.TotalSeconds < 5
 
                     Threading.Thread.Sleep(1)
                 End While
