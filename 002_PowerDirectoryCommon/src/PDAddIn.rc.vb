@@ -136,6 +136,7 @@ Module modResourceAddIn
                     ' "Dial" sets arrRes(1, 12) to Dial. Short lines or columns above 101 throw
                     ' and are dropped.
                     AtRowFound = Val(lineIniFile.Substring(0, 1))
+                    blnContainsResource = (AtRowFound = 0)
                     AtColFound = Val(lineIniFile.Substring(1, 4))
                     arrRes(AtRowFound, AtColFound) = Replace(lineIniFile.Substring(6).Trim(), Chr(34), "")
 
