@@ -63,6 +63,7 @@ Public Class TraceForm
 
     Private Sub TraceForm_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
+            If e.CloseReason = CloseReason.WindowsShutDown Then Exit Sub
             ' Closing only hides the form, so the instance, its list and its UDP client stay
             ' alive. Escape also ends up here.
             e.Cancel = True
