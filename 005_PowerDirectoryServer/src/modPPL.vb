@@ -423,9 +423,10 @@ Public Class clsGetContactAsnych
             threadFinished = False
             threadGetContact.Start()
             Dim starttime As Double = Microsoft.VisualBasic.DateAndTime.Timer
+            Dim swTimer As System.Diagnostics.Stopwatch = System.Diagnostics.Stopwatch.StartNew()
             Dim isTimeout As Boolean
             Do Until threadFinished = True
-                If Microsoft.VisualBasic.DateAndTime.Timer - starttime > Timeout Then
+                If swTimer.Elapsed.TotalSeconds > Timeout Then
                     isTimeout = True
                     Exit Do
                 End If
