@@ -125,6 +125,15 @@ Public Class PDCommonJobs
     End Sub
 
     <Fact>
+    Public Sub SearchNameOrNumber_NumberClickDialsTheNumberToDial()
+        srv.Answer = Function(p) "<xml><Item><Name>Meier, Anna</Name><Number>+49 89 1234</Number><NumberToDial>0891234</NumberToDial></Item></xml>"
+        WriteIni("Server=" & srv.Address, "Device=4711", "DialMethod=6")
+        pdc.SearchNameOrNumber("Meier")
+        ClickCell(modOLAddIn.SearchResultWindow, 0, 1)
+        Assert.Equal("/?Command=DIAL&Device=4711&Target=0891234", srv.WaitFor("/?Command"))
+    End Sub
+
+    <Fact>
     Public Sub SearchNameOrNumber_ShowsRows_NumberClickDials_MailClickOpensMail()
         WriteIni("Server=" & srv.Address, "Device=4711", "DialMethod=6")
         pdc.SearchNameOrNumber("Meier")

@@ -65,6 +65,23 @@ Public Class PhonebookTests
         Assert.Equal(Enumerable.Range(0, 10), types)
     End Sub
 
+    ''' <summary>A book the page cannot fill (a Web book from the ini) keeps its settings when another is selected.</summary>
+    <Fact>
+    Public Sub BookList_AWebBookKeepsItsUrlThroughASelection()
+        ShowPage("PHONEBOOK")
+        Dim web As New AllPhoneBooks.strucPhonebook With {.Name = "Lookup", .DataSource = AllPhoneBooks.enumDataSource.Web, .URL = "http://lookup.example/?q="}
+        UI(Sub()
+               With Window()
+                   RemoveAllBooks(Window)
+                   AddBook(Window, "People", 0)
+                   .Phonebook_lviewPhonebooks.Items.Add(New ListViewItem(web.Name) With {.Tag = web})
+                   .Phonebook_lviewPhonebooks.Items(1).Selected = True
+                   .Phonebook_lviewPhonebooks.Items(0).Selected = True
+               End With
+           End Sub)
+        Assert.Equal("http://lookup.example/?q=", web.URL)
+    End Sub
+
 
     ''' <summary>
     ''' ODBC (services.sh: PostgreSQL through the DSN PowerDirectoryTest): the DSN, table and field
@@ -162,6 +179,16 @@ Public Class PhonebookTests
         Assert.True(WaitUntil(Function() Not MSExchangeFolderWindow.Visible))
         ' Only EWS folders carry an ID.
         Assert.Equal({"Team", If(method = 1, "Contacts/Team", "")}, UI(Function() {Window.Phonebook_txtMSExchangeFoldername.Text, Window.Phonebook_txtMSExchangeFolderID.Text}))
+        If method = 1 Then Return
+        ' WebDAV's root folder is the mailbox itself, which the readers name by an empty folder name.
+        UIPost(Sub() Window.Phoenbook_cmdMSExchangeFolder.PerformClick())
+        Assert.True(WaitUntil(Function() MSExchangeFolderWindow.Visible AndAlso MSExchangeFolderWindow.TreeViewFolder.Nodes.Count = 1))
+        UI(Sub()
+               MSExchangeFolderWindow.TreeViewFolder.SelectedNode = MSExchangeFolderWindow.TreeViewFolder.Nodes(0)
+               MSExchangeFolderWindow.OK_Button.PerformClick()
+           End Sub)
+        Assert.True(WaitUntil(Function() Not MSExchangeFolderWindow.Visible))
+        Assert.Equal("", UI(Function() Window.Phonebook_txtMSExchangeFoldername.Text))
     End Sub
 
     <Fact>
@@ -303,10 +330,14 @@ Public Class PhonebookTests
         UI(Sub()
                Assert.Equal("40", NumberingPlanWindow.Numberingplan_txtArea.Text)
                NumberingPlanWindow.Numberingplan_txtArea.Text = "30"
+               NumberingPlanWindow.Numberingplan_txtMaxDigits.Text = ""
+               NumberingPlanWindow.Numberingplan_cboAccessDelivered.SelectedIndex = 1
                NumberingPlanWindow.cmdClose.PerformClick()
            End Sub)
         Assert.True(WaitUntil(Function() Not NumberingPlanWindow.Visible))
         Assert.Equal("30", Departments.InterimNumberPlan.strAreaCode)
+        ' An empty max-digits field does not cost the settings after it.
+        Assert.True(Departments.InterimNumberPlan.boolCutAccessCode)
     End Sub
 
 
@@ -352,11 +383,18 @@ Public Class PhonebookTests
     Public Sub Rules_FieldListsOfAFileWithAndWithoutRecordNames()
         Start()
         File.WriteAllText(Path.Combine(Dir, "Data", "plain.csv"), " Nr ; Who " & vbCrLf & "0309999;Eve Adams" & vbCrLf)
+        File.WriteAllText(Path.Combine(Dir, "Data", "quoted.csv"), """Nr;Who" & vbCrLf & "0309999;Eve Adams" & vbCrLf)
         UI(Sub()
                Dim fields As ArrayList = Books.FileGetFieldList("plain.csv", "", False)
                Assert.Equal(99, fields.Count)
                Assert.Equal("Column 2", fields(1))
                Assert.Equal(New Object() {"Nr", "Who"}, Books.FileGetFieldList("plain.csv", "", True).ToArray)
+               Assert.Equal(New Object() {"Nr", "Who"}, Books.FileGetFieldList("quoted.csv", "", True).ToArray)
+               ' ReadBook finds the trimmed names that the lists offer in the spaced header.
+               Dim book As New AllPhoneBooks.strucPhonebook With {.DataSource = AllPhoneBooks.enumDataSource.File, .FileName = "plain.csv", .FileRecordDescription = True, .FieldName1 = "Who"}
+               book.arrFieldPhoneList.Add(New AllPhoneBooks.clsFieldPhoneData With {.FieldName = "Nr", .Attribute = AllPhoneBooks.enumAttribute.Business})
+               Assert.True(Books.ReadBook("", book))
+               Assert.Equal({"Eve Adams", "0309999"}, {CType(book.Data(1), AllPhoneBooks.strucPhonebookData).Name, CType(book.Data(1), AllPhoneBooks.strucPhonebookData).Number})
            End Sub)
     End Sub
 

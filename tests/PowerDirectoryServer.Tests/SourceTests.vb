@@ -103,6 +103,15 @@ Public Class SourceTests
     End Sub
 
     <Fact>
+    Public Sub File_HeaderNamesAreFoundTrimmedAndAnOpenQuoteEndsAtTheSeparator()
+        WriteData("Spaced.csv", "Phone, Name" & vbLf & "030123,Una Lee" & vbLf)
+        Dim b As AllPhoneBooks.strucPhonebook = Nothing
+        Assert.StartsWith("Una Lee|030123|Business|", Assert.Single(Load(AllPhoneBooks.enumDataSource.File, "_FileName=Spaced.csv" & vbLf & "_FileRecordDescription=yes" & vbLf &
+                     "_FieldName1=Name" & vbLf & "_FieldPhone=Phone||2", b)))
+        Assert.Equal({"ab", "c"}, Books.GetArrayFromSeparatedString("""ab,c", ",").Cast(Of String))
+    End Sub
+
+    <Fact>
     Public Sub LotusNotes_PeopleViewDocumentsWithAName()
         Dim b As AllPhoneBooks.strucPhonebook = Nothing
         Dim db As String = WriteData("names.csv",

@@ -92,6 +92,20 @@ Public Class TelephonyTests
     End Sub
 
     <Fact>
+    Public Sub EstablishedCall_OnTheFourthLine_StaysOnItsLine()
+        Dim ts As clsTSAPI = StartMonitors("tsline", "201")
+        Dim dev As clsStrucDevice = getDevice("201", "tsline")
+        For i As Integer = 0 To 3
+            dev.PhoneStates(i).CallID = 41 + i
+        Next
+        Dim le As Func(Of Integer, String) = Function(n) ChrW(n And 255) & ChrW((n >> 8) And 255) & ChrW((n >> 16) And 255) & ChrW((n >> 24) And 255)
+        ' an unsolicited (class 4) established event of call 44 on the monitor of 201
+        ts.eventbuf = le(0) & ChrW(4) & ChrW(0) & ChrW(clsTSAPI.ESTABLISHEDEVENT) & ChrW(0) & le(CInt(ts.get_moncrossref("201"))) & le(44) & New String(ChrW(0), 300)
+        ts.BufferAnalyse(ts.eventbuf, "")
+        Assert.Equal(1, dev.PhoneStates.Count(Function(p) p.CallID = 44))
+    End Sub
+
+    <Fact>
     Public Sub DialNow_MakesTheCallFromTheDevice()
         Dim ts As clsTSAPI = StartMonitors("tsdial", "201")
         ts.Dial_now("201", "0891234")

@@ -73,6 +73,10 @@ Public Class WebServerTests
         Assert.Contains("Sam Smith", menu)
         Assert.DoesNotContain("John Smith", menu)
         Assert.Contains("Sam Smith", Xml("Aastra/XML/1/Search.xml?SearchFor=Smith"))
+        ' Only the department segment is cut, not the same letters later in the path.
+        Dim url As String = "Aastra/XML/Sales/SalesTeam/Search.xml"
+        Assert.Equal("Sales", Departments.GetDepartmentByURL(url).Name)
+        Assert.Equal("Aastra/XML/SalesTeam/Search.xml", url)
     End Sub
 
     <Fact>
