@@ -284,16 +284,16 @@ Public Class TraceForm
 
     Public Sub addLog(ByVal arrData As String())
         Dim tempListViewItem As New ListViewItem
-        Dim tempType As String
+        Dim tempTime As String
         Dim tempText As String
-        tempType = prepareFromSend(arrData(1))
-        Dim strIPAddr As String
-        strIPAddr = arrData(2)
+        tempTime = prepareFromSend(arrData(1))
+        Dim strType As String
+        strType = arrData(2)
         tempText = "SERVER: " & prepareFromSend(arrData(3))
         Try
-            ' Invoke runs log_add on the form's thread and waits for it. Field 2, the address, is
-            ' passed as the type.
-            Me.Invoke(oLog_Add_Delegate, New String() {strIPAddr, tempText})
+            ' Invoke runs log_add on the form's thread and waits for it. Field 2 is passed as the
+            ' type.
+            Me.Invoke(oLog_Add_Delegate, New String() {strType, tempText})
         Catch ex As Exception
         End Try
         System.Windows.Forms.Application.DoEvents()
@@ -311,7 +311,7 @@ Public Class TraceForm
     Private Sub UDPClientTrace_DataArrival(ByVal Data As String, ByVal IPAddr As System.Net.IPAddress) Handles UDPClientTrace.DataArrival
         Try
             Dim arrData As String()
-            ' Expected format is TRACEDATA,type,address,text. Fewer than four fields throws in
+            ' Expected format is TRACEDATA,time,type,text. Fewer than four fields throws in
             ' addLog and is swallowed here.
             arrData = Split(Data, ",")
             Select Case arrData(0)
