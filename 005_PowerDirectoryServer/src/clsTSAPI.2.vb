@@ -37,15 +37,15 @@ Partial Public Class clsTSAPI
         ' Function : Gets the TSAPI version information
         Dim tempdata, TempLength As String
         Dim returnvalue As Integer
-        Dim message_Renamed As String = New String(ControlChars.NullChar, 32)
+        Dim message As String = New String(ControlChars.NullChar, 32)
         Dim TempInvokeID As String = New String(ControlChars.NullChar, 4)
         tempdata = ""
-        message_Renamed = clsGeneral.hex2string("2B 0C 02 89 3D 2A 6E") + New String(ControlChars.NullChar, 25)
+        message = clsGeneral.hex2string("2B 0C 02 89 3D 2A 6E") + New String(ControlChars.NullChar, 25)
         TempInvokeID = clsGeneral.hex2string("05 00")
         tempdata = TempInvokeID
         ' The payload is the 2-character prefix alone, so Len is 2.
         TempLength = Left(clsGeneral.dec2longstring(Len(tempdata)), 2)
-        tempdata = message_Renamed + TempLength + tempdata
+        tempdata = message + TempLength + tempdata
         returnvalue = cstaEscapeService(ACShandle, InvokeID, tempdata)
         TSAPIVersionInformation = returnvalue
         add_ID(returnvalue, Me.devicevar, "cstaEscapeService-ReqFunction - VersionInformation")
@@ -164,14 +164,14 @@ Partial Public Class clsTSAPI
         Dim TempInvokeID As String
         Dim returnvalue As Integer
         Dim tempdata, TempLength As String
-        Dim message_Renamed As String = New String(ControlChars.NullChar, 32)
+        Dim message As String = New String(ControlChars.NullChar, 32)
         TempInvokeID = New String(ControlChars.NullChar, 4)
         tempdata = ""
         TempLength = ""
         Dim ret_t As Long
         Try
             tempdata = ""
-            message_Renamed = clsGeneral.hex2string("2B 0C 02 89 3D 2A 7B") + New String(ControlChars.NullChar, 25)
+            message = clsGeneral.hex2string("2B 0C 02 89 3D 2A 7B") + New String(ControlChars.NullChar, 25)
             TempInvokeID = clsGeneral.hex2string("30 82 01 04")
             tempdata &= strID
             ' Pads the name with nulls to exactly 256 characters. A name longer than 256 makes the
@@ -182,7 +182,7 @@ Partial Public Class clsTSAPI
             ' With a one-character strID that is 4 + 1 + 256 = 261. Only the first two characters
             ' of the converted length are kept.
             TempLength = Left(clsGeneral.dec2longstring(Len(tempdata)), 2)
-            tempdata = message_Renamed & TempLength & tempdata
+            tempdata = message & TempLength & tempdata
             InvokeID = 6
         Catch ex As Exception
             Try
@@ -419,7 +419,7 @@ Partial Public Class clsTSAPI
 
     Public Sub add_ID(ByVal ID As String, _
                       ByVal device As String, _
-                      ByVal command_Renamed As String, _
+                      ByVal command As String, _
                       Optional ByVal strRegisteredDevice As String = "")
 
         'add this optional parameter as there were a lot off changes to make if it was referenced by device which contains a '\0' which would lead to a runtime error
@@ -428,7 +428,7 @@ Partial Public Class clsTSAPI
 
             objInvokeIDTable.strDevice = device
             objInvokeIDTable.strInvokeID = ID
-            objInvokeIDTable.strCommand = command_Renamed
+            objInvokeIDTable.strCommand = command
 
             objInvokeIDTable.strRegisteredDevice = strRegisteredDevice
 
