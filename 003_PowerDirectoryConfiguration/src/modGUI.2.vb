@@ -135,9 +135,9 @@ Partial Module modGUI
     ''' </summary>
     Public Sub WindowsClosePaint2(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
         Try
-            Using RedPen As New Drawing.Pen(GUIColorText1, 2)
-                e.Graphics.DrawLine(RedPen, 4, 4, 11, 11)
-                e.Graphics.DrawLine(RedPen, 4, 11, 11, 4)
+            Using ThickPen As New Drawing.Pen(GUIColorText1, 2)
+                e.Graphics.DrawLine(ThickPen, 4, 4, 11, 11)
+                e.Graphics.DrawLine(ThickPen, 4, 11, 11, 4)
             End Using
         Catch
         End Try
@@ -146,9 +146,9 @@ Partial Module modGUI
     Public Sub WindowsClosePaint(ByVal sender As System.Object, _
                                  ByVal e As System.Windows.Forms.PaintEventArgs)
         Try
-            Using RedPen As New Drawing.Pen(GUIColorWindowsButton, 2)
-                e.Graphics.DrawLine(RedPen, 4, 4, 11, 11)
-                e.Graphics.DrawLine(RedPen, 4, 11, 11, 4)
+            Using ThickPen As New Drawing.Pen(GUIColorWindowsButton, 2)
+                e.Graphics.DrawLine(ThickPen, 4, 4, 11, 11)
+                e.Graphics.DrawLine(ThickPen, 4, 11, 11, 4)
             End Using
         Catch
         End Try
@@ -159,8 +159,8 @@ Partial Module modGUI
     ''' </summary>
     Public Sub WindowsMinimizePaint(ByVal sender As System.Object, _
                        ByVal e As System.Windows.Forms.PaintEventArgs)
-        Using RedPen As New Drawing.Pen(GUIColorWindowsButton, 2)
-            e.Graphics.DrawLine(RedPen, 4, 11, 11, 11)
+        Using ThickPen As New Drawing.Pen(GUIColorWindowsButton, 2)
+            e.Graphics.DrawLine(ThickPen, 4, 11, 11, 11)
         End Using
     End Sub
 
@@ -170,8 +170,8 @@ Partial Module modGUI
     ''' </summary>
     Public Sub WindowsMaximizePaint(ByVal sender As System.Object, _
                                        ByVal e As System.Windows.Forms.PaintEventArgs)
-        Using RedPen As New Drawing.Pen(GUIColorWindowsButton, 2)
-        Using BlackPen As New Drawing.Pen(GUIColorWindowsButton, 1)
+        Using ThickPen As New Drawing.Pen(GUIColorWindowsButton, 2)
+        Using ThinPen As New Drawing.Pen(GUIColorWindowsButton, 1)
         Dim rect As New Rectangle(4, 4, 7, 7)
 
         Dim dd As Object = rect
@@ -184,16 +184,16 @@ Partial Module modGUI
                 ' 11.
                 rect.Location = New Point(2, 6)
                 dd.Location = New Point(6, 4)
-                e.Graphics.DrawRectangle(BlackPen, rect)
-                e.Graphics.DrawLine(RedPen, 2, 6, 10, 6)
-                e.Graphics.DrawLine(RedPen, 6, 4, 14, 4)
-                e.Graphics.DrawLine(BlackPen, 6, 6, 6, 4)
-                e.Graphics.DrawLine(BlackPen, 13, 4, 13, 11)
-                e.Graphics.DrawLine(BlackPen, 13, 11, 9, 11)
+                e.Graphics.DrawRectangle(ThinPen, rect)
+                e.Graphics.DrawLine(ThickPen, 2, 6, 10, 6)
+                e.Graphics.DrawLine(ThickPen, 6, 4, 14, 4)
+                e.Graphics.DrawLine(ThinPen, 6, 6, 6, 4)
+                e.Graphics.DrawLine(ThinPen, 13, 4, 13, 11)
+                e.Graphics.DrawLine(ThinPen, 13, 11, 9, 11)
             Else
                 ' The thick line marks the top edge of the 7 by 7 square at (4,4).
-                e.Graphics.DrawLine(RedPen, 4, 4, 12, 4)
-                e.Graphics.DrawRectangle(BlackPen, rect)
+                e.Graphics.DrawLine(ThickPen, 4, 4, 12, 4)
+                e.Graphics.DrawRectangle(ThinPen, rect)
             End If
         Catch
         End Try
