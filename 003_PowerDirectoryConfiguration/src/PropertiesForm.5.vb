@@ -4,7 +4,7 @@ Partial Public Class PropertiesForm
 
 #Region "Panel_Bottom"
 
-    Private Sub Panel_Bootom_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel_Bottom.Paint
+    Private Sub Panel_Bottom_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel_Bottom.Paint
 
         Dim p As Pen
         Dim p2 As Pen
