@@ -53,7 +53,7 @@ Public Module modDatabase
         Try
             conn.Open()
             Using cmd As DbCommand = conn.CreateCommand
-                ' The same query the book's load runs (MainForm.4.vb), so the names match its columns.
+                ' The same query the book's load runs (MainForm.BookLoadWorker.vb), so the names match its columns.
                 cmd.CommandText = "SELECT * FROM " & strTable
                 Using reader As DbDataReader = cmd.ExecuteReader(CommandBehavior.SchemaOnly)
                     For i As Integer = 0 To reader.FieldCount - 1
@@ -128,7 +128,7 @@ Public Module modDatabase
     End Function
 
     ''' <summary>
-    ''' The sheets without the "$" the provider names them with: the book's load adds it (MainForm.4.vb).
+    ''' The sheets without the "$" the provider names them with: the book's load adds it (MainForm.BookLoadWorker.vb).
     ''' </summary>
     Public Function ExcelGetSheetList(ByVal strFileName As String) As ArrayList
         Dim arr As New ArrayList
