@@ -1,6 +1,6 @@
 ''' <summary>
 ''' One monitored telephone device of a PBX (TSAPI) or TAPI line. The server's call-state members
-''' (PhoneStates, WP) are in clsStrucDevice.2.vb.
+''' (PhoneStates, WP) are in clsStrucDevice.CallState.vb.
 ''' </summary>
 Partial Public Class clsStrucDevice
     Public Device As String = ""
