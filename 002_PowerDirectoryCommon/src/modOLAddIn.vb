@@ -246,11 +246,9 @@ Friend Module modOLAddIn
                         Try : MsgBox(ex.Message) : Catch : End Try
                     End Try
                 Case PDCommon.enumDialMethod.TEL
-                    Dim myWebclient As New WebClient
                     Dim myURL As String = "tel://" & myNumber
                     System.Diagnostics.Process.Start(myURL)
                 Case PDCommon.enumDialMethod.WTAI
-                    Dim myWebclient As New WebClient
                     Dim myURL As String = "wtai://" & myNumber
                     System.Diagnostics.Process.Start(myURL)
                 Case PDCommon.enumDialMethod.TAPI

@@ -154,11 +154,9 @@ Module modOLAddIn
 
 
                 Case SetupForm.enumDialMethod.TEL
-                    Dim objHTTP As New Net.WebClient
                     url = "tel://" & NumberForDial
                     Process.Start(url)
                 Case SetupForm.enumDialMethod.WTAITEL
-                    Dim objHTTP As New Net.WebClient
                     url = "wtai://" & NumberForDial
                     Process.Start(url)
 
