@@ -118,7 +118,6 @@ Public Class clsWebClient
 			Try
 			Catch
 			End Try
-			strRequest = HttpUtility.UrlDecode(strRequest)
 			strRoot = Me.clientSocket.LocalEndPoint.ToString
 
 
@@ -302,7 +301,6 @@ Public Class clsWebClient
 		Try
 			strRequest = ""
 			strRequest &= System.Text.Encoding.Default.GetString(ReceiveParam.bytes, 0, ReceiveParam.count)
-			strRequest = HttpUtility.UrlDecode(strRequest)
 			strRoot = Me.clientSocket.LocalEndPoint.ToString
 
 
@@ -865,7 +863,7 @@ Public Class clsWebClient
 			Try
 				PageContent = PageContent.Replace("%[Address1]%", SettingsBS.MapRouteStartAddress)
 				If pbd1.Address.Trim.Length > 0 Then
-					PageContent = PageContent.Replace("%[Address2]%", pbd1.Address.Replace(vbCrLf, " "))
+					PageContent = PageContent.Replace("%[Address2]%", clsGeneral.FormatForXML(pbd1.Address.Replace(vbCrLf, " ")))
 				Else
 					PageContent = PageContent.Replace("%[Address2]%", "")
 				End If
@@ -878,7 +876,7 @@ Public Class clsWebClient
 				PageContent = PageContent.Replace("%[Name2]%", Name2)
 
 				PageContent = PageContent.Replace("%[Zoom]%", intPartLevel)
-				If WP.sMapType.Length = 0 Then
+				If Array.IndexOf(New String() {"ROADMAP", "SATELLITE", "HYBRID", "TERRAIN"}, WP.sMapType.ToUpper) < 0 Then
 					WP.sMapType = "ROADMAP"
 				End If
 
@@ -1718,7 +1716,7 @@ Public Class clsWebClient
 			sb.AppendLine("<td class='tsdls'>")
 			sb.AppendLine("</td>")
 			sb.AppendLine("<td class='tsdi' valign='bottom'>")
-			sb.AppendLine("" & arrRes(SettingsBS.resvar, 485) & "/" & arrRes(SettingsBS.resvar, 486) & ":<br><input class='tsdibox' type='Search:' name='SearchFor' id='SearchFor' value='" & WP.sSearch & "' onKeyUp='''if(event.keyCode==13)SubmitFormAction('Search','')'''>")
+			sb.AppendLine("" & arrRes(SettingsBS.resvar, 485) & "/" & arrRes(SettingsBS.resvar, 486) & ":<br><input class='tsdibox' type='Search:' name='SearchFor' id='SearchFor' value='" & HttpUtility.HtmlEncode(WP.sSearch) & "' onKeyUp='''if(event.keyCode==13)SubmitFormAction('Search','')'''>")
 			sb.AppendLine("</td>")
 			sb.AppendLine("<td class='tsds' valign='bottom'>")
 			sb.AppendLine("<img src='/Web/search.png' name='SearchButton' value='' title='" & arrRes(SettingsBS.resvar, 1020) & "' onClick='''SubmitFormAction('Search','')'''>")
@@ -2107,8 +2105,8 @@ Public Class clsWebClient
 							sb.AppendLine(("<postfield name='''ccompany''' value='''$ccompany'''/>"))
 							sb.AppendLine(("<postfield name='''cattribute''' value='''$cattribute'''/>"))
 							sb.AppendLine(("<postfield name='''cemail''' value='''$cemail'''/>"))
-							sb.AppendLine(("<postfield name='''caddress''' value='''$address'''/>"))
-							sb.AppendLine(("<postfield name='''SearchFor''' value='''" & XMLP.sSearch & "'''/>"))
+							sb.AppendLine(("<postfield name='''caddress''' value='''$caddress'''/>"))
+							sb.AppendLine(("<postfield name='''SearchFor''' value='''" & clsGeneral.FormatForXML(XMLP.sSearch) & "'''/>"))
 
 							sb.AppendLine("</go></onevent>")
 							sb.AppendLine("<onevent type='''onenterbackward'''>")
@@ -2287,7 +2285,7 @@ Public Class clsWebClient
 		Try
 
 			'-------file requests
-			strRequest2 = appPath & strRequest
+			strRequest2 = appPath & HttpUtility.UrlDecode(strRequest)
 			strRequest2 = strRequest2.Replace("/", "\")
 
 			If Not IsInsideAppPath(strRequest2) Then
@@ -2370,6 +2368,11 @@ Public Class clsWebClient
 				Case Else
 					arrRequest = Split(strRequest, "&")
 			End Select
+			'decode each parameter only after the split, so an encoded "&" or "?" stays in its value
+			For Wendel = 0 To UBound(arrRequest)
+				arrRequest(Wendel) = HttpUtility.UrlDecode(arrRequest(Wendel))
+			Next
+			strRequest = HttpUtility.UrlDecode(strRequest)
 
 			wp.Dept = Departments.GetDepartmentByURL(strRequest)
 
@@ -2689,6 +2692,11 @@ Public Class clsWebClient
 					arrRequest = Split(strRequest, "&")
 
 			End Select
+			'decode each parameter only after the split, so an encoded "&" or "?" stays in its value
+			For Wendel = 0 To UBound(arrRequest)
+				arrRequest(Wendel) = HttpUtility.UrlDecode(arrRequest(Wendel))
+			Next
+			strRequest = HttpUtility.UrlDecode(strRequest)
 
 			wp.Dept = Departments.GetDepartmentByURL(strRequest)
 

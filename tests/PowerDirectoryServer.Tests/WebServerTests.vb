@@ -33,9 +33,9 @@ Public Class WebServerTests
 
     <Fact>
     Public Sub AastraIncomingAndOnhook()
-        Dim incoming As String = Xml("Aastra/XML/SearchIncoming.xml?SearchFor=+49891234")
+        Dim incoming As String = Xml("Aastra/XML/SearchIncoming.xml?SearchFor=%2B49891234")
         Assert.Contains("<Line Align=""left"">John Smith</Line>", incoming)
-        Assert.Equal("NORESULT", Xml("Aastra/XML/SearchIncoming.xml?SearchFor=+49899999"))
+        Assert.Equal("NORESULT", Xml("Aastra/XML/SearchIncoming.xml?SearchFor=%2B49899999"))
         Assert.Contains("2:05</Line>", Xml("Aastra/XML/Onhook.xml?Duration=125"))
         Assert.Contains("1:01:01</Line>", Xml("Aastra/XML/Onhook.xml?Duration=3661"))
     End Sub
@@ -46,7 +46,7 @@ Public Class WebServerTests
         Dim menu As String = Xml("Cisco/XML/Search.xml?SearchFor=Smith")
         Assert.Contains("<MenuItem><Name>John Smith  +49 89 1234</Name><URL>Dial:", menu)
         Dim incoming As New System.Xml.XmlDocument
-        incoming.LoadXml(Xml("Cisco/XML/SearchIncoming.xml?SearchFor=+49891235"))
+        incoming.LoadXml(Xml("Cisco/XML/SearchIncoming.xml?SearchFor=%2B49891235"))
         Assert.Equal("Mary Smith  +49 89 1235", incoming.SelectSingleNode("/CiscoIPPhoneMenu/MenuItem/Name").InnerText)
     End Sub
 
@@ -55,6 +55,7 @@ Public Class WebServerTests
         Dim list As String = Xml("Aastra/WML/Search.wml?SearchFor=Smith")
         Assert.Contains("<a href=""wtai://wp/mc;", list)
         Assert.Contains("<setvar name=""cname"" value=""John Smith""/>", list)
+        Assert.Contains("<postfield name=""caddress"" value=""$caddress""/>", list)
         Dim detail As String = Xml("Aastra/WML/Search.wml?Command=detail&cName=John Smith&cNumber=+49891234&cEmail=js@example.com")
         Assert.Contains("<card id=""carddetail"" title=""John Smith"">", detail)
         Assert.Contains("js@example.com", detail)
@@ -113,6 +114,7 @@ Public Class WebServerTests
         Assert.Contains("Person 01", first)
         Assert.Contains("Person 10", first)
         Assert.DoesNotContain("Person 11", first)
+        Assert.Contains("value='Person&#39;s'", Page("?Command=Search&SearchFor=Person's"))
         Dim second As String = Page("?Command=Search&SearchFor=Person&Content=SEARCH&SubmitAction=DataChunk&SubmitParam=2")
         Assert.Contains("Person 11", second)
         Assert.Contains("Person 20", second)
@@ -143,6 +145,15 @@ Public Class WebServerTests
         Assert.Contains("address: ""1 Main Street, Springfield""", map)
         Assert.Contains("google.maps.MapTypeId.ROADMAP", map)
         Assert.DoesNotContain("%[", map)
+        wp = New clsWebParam
+        wp.sCommand = "Map"
+        wp.sAddress = "Jones & Co, 5 Elm Row"
+        wp.sMapType = "satellite"
+        map = CStr(Run("RequestRoute", wp))
+        Assert.Contains("address: ""Jones &amp; Co, 5 Elm Row""", map)
+        Assert.Contains("google.maps.MapTypeId.SATELLITE", map)
+        wp.sMapType = "street"
+        Assert.Contains("google.maps.MapTypeId.ROADMAP", CStr(Run("RequestRoute", wp)))
 
         SettingsBS.MapRouteStartAddress = "2 High Street||3 Low Road"
         wp = New clsWebParam
@@ -196,6 +207,8 @@ Public Class WebServerTests
             Assert.Contains("Content-Type: text/xml", reply)
             Assert.Contains("Content-Length: " & Text.Encoding.UTF8.GetByteCount(body) & vbCrLf, reply)
             Assert.Contains("<MenuItem><Name>Mary Smith  +49 89 1235</Name>", body)
+            ' an encoded "&" stays in the search term
+            Assert.Contains("<postfield name=""SearchFor"" value=""Smithers &amp; Sons""/>", HttpGet("/Aastra/WML/Search.wml?SearchFor=Smithers%20%26%20Sons"))
         Finally
             LicenseRA.arrIPAccessedDaily.Remove("127.0.0.1")
         End Try
