@@ -97,6 +97,7 @@ Public Class clsLDAPServer
                     End SyncLock
 
                     OnConnected(objClient)
+                    objClient.BeginReceive()
                     retBytes = New Object() {"New connection"}
 
                 Catch ex As Exception

@@ -44,8 +44,14 @@ Public Class clsLDAPSocketClient
 
         ' Start
         RaiseEvent Connected(Me)
-        mobjClient.GetStream.BeginRead(marData, 0, 1024, AddressOf Me.DoStreamReceive, Nothing)
 
+    End Sub
+
+    ''' <summary>
+    ''' Starts reading; the server calls it once its handlers are attached, so no request is lost.
+    ''' </summary>
+    Public Sub BeginReceive()
+        mobjClient.GetStream.BeginRead(marData, 0, 1024, AddressOf Me.DoStreamReceive, Nothing)
     End Sub
 
     Private Sub DoStreamReceive(ByVal ar As IAsyncResult)
