@@ -28,11 +28,11 @@ Public Class GoogleKeyForm
 
     Private Sub GoogleKeyForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            ' Any failed lookup skips the rest; if it fails here the box stays empty and closing
-            ' then stores an empty key.
-            Me.Text = arrRes(SettingsBS.resvar, 1875)
-
+            ' The key is shown first, so a failed lookup, which skips the rest, cannot leave the
+            ' box empty and have closing store an empty key.
             txtGoogleKey.Text = SettingsBS.GoogleKey
+
+            Me.Text = arrRes(SettingsBS.resvar, 1875)
 
             lblGoogleKey.Text = arrRes(SettingsBS.resvar, 1875) & ":"
             lblComment.Text = arrRes(SettingsBS.resvar, 1876)

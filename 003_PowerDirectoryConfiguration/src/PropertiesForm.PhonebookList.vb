@@ -470,7 +470,7 @@ Partial Public Class PropertiesForm
 
                 Case AllPhoneBooks.enumDataSource.URL
 
-                    Phonebook_cboType.Text = Phonebook_cboType.Items(999).ToString ' "Data from internet or intranet"
+                    Phonebook_cboType.SelectedIndex = -1 ' the type list has no item for data from the internet or intranet
                     Phonebook_txtUrl.Text = PhonebookSelected.URL
                     Phonebook_txtUrlSearch.Text = PhonebookSelected.URLSearch
                     Phonebook_txtUrlSearchName.Text = PhonebookSelected.URLSearchName
@@ -479,11 +479,11 @@ Partial Public Class PropertiesForm
 
                 Case AllPhoneBooks.enumDataSource.LinkedTSACD
 
-                    Phonebook_cboType.Text = Phonebook_cboType.Items(997).ToString
+                    Phonebook_cboType.SelectedIndex = -1 ' nor for the linked sources
 
                 Case AllPhoneBooks.enumDataSource.LinkedTSARC
 
-                    Phonebook_cboType.Text = Phonebook_cboType.Items(998).ToString ' "TSAcoustic Link"
+                    Phonebook_cboType.SelectedIndex = -1
                     Phonebook_chkCutTrunkAccessCode.Checked = PhonebookSelected.CutTrunkAccessCode
 
                 Case AllPhoneBooks.enumDataSource.LotusNotes

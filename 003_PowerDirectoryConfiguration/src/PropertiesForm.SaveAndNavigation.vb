@@ -146,20 +146,24 @@ Partial Public Class PropertiesForm
         '-------------------------------------------------------------------------------------------------------
         ' Configuration
         '-------------------------------------------------------------------------------------------------------
-        SettingsBS.WebServer = Config_chkHTTPServer.Checked
-        ' This section has no Try. Empty or non-numeric port text makes CInt throw out of the
-        ' handler, which skips every later section and write_ini.
-        SettingsBS.WebServerPort = CInt(Config_txtPort.Text)
+        Try
+            SettingsBS.WebServer = Config_chkHTTPServer.Checked
+            ' CInt throws on empty or non-numeric port text. The Catch then skips the rest of
+            ' this section, which keeps its earlier values, and the later sections are saved.
+            SettingsBS.WebServerPort = CInt(Config_txtPort.Text)
 
-        'LDAP
-        SettingsBS.boolLDAPServer = Config_chkLDAPServer.Checked
-        SettingsBS.dwLDAPServerPort = CInt(Config_txtLDAPServerPort.Text)
-        SettingsBS.LDAPSeparateRecords = Config_chkLDAPSeparateRecord.Checked
+            'LDAP
+            SettingsBS.boolLDAPServer = Config_chkLDAPServer.Checked
+            SettingsBS.dwLDAPServerPort = CInt(Config_txtLDAPServerPort.Text)
+            SettingsBS.LDAPSeparateRecords = Config_chkLDAPSeparateRecord.Checked
 
-        'File Server
-        SettingsBS.boolExportFileServer = Config_chkFileServer.Checked
-        SettingsBS.ExportFileName = Config_txtExportFile.Text
-        SettingsBS.ExportFileType = Config_cboExportType.Text
+            'File Server
+            SettingsBS.boolExportFileServer = Config_chkFileServer.Checked
+            SettingsBS.ExportFileName = Config_txtExportFile.Text
+            SettingsBS.ExportFileType = Config_cboExportType.Text
+        Catch ex As Exception
+            log_add("INTERN", "Error when saving Configuration: " & ex.Message)
+        End Try
 
         '-------------------------------------------------------------------------------------------------------
         ' Numbering Plan

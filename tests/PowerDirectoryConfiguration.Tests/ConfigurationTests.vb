@@ -57,6 +57,14 @@ Public Class ConfigurationTests
         Finally
             SettingsBS = saved
         End Try
+        ' An empty port box keeps the port, and the other pages are still saved.
+        UI(Sub()
+               Window.Config_txtPort.Text = ""
+               Window.Numberingplan_txtArea.Text = "40"
+               Window.OK_Button.PerformClick()
+           End Sub)
+        Assert.Equal(8090, SettingsBS.WebServerPort)
+        Assert.Equal("40", SettingsBS.strAreaCode)
     End Sub
 
     <Fact>

@@ -76,6 +76,8 @@ Public Class PhonebookTests
                    AddBook(Window, "People", 0)
                    .Phonebook_lviewPhonebooks.Items.Add(New ListViewItem(web.Name) With {.Tag = web})
                    .Phonebook_lviewPhonebooks.Items(1).Selected = True
+                   Assert.Equal(web.URL, .Phonebook_txtUrl.Text)
+                   Assert.Equal(-1, .Phonebook_cboType.SelectedIndex)
                    .Phonebook_lviewPhonebooks.Items(0).Selected = True
                End With
            End Sub)
