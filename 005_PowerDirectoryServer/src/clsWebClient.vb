@@ -2021,27 +2021,27 @@ Public Class clsWebClient
 						If strCommand = "DETAIL" Then
 							sb.AppendLine("<?xml version='''1.0'''?>")
 							sb.AppendLine("<wml>")
-							sb.AppendLine("<card id='''carddetail''' title='''" & XMLP.cName & "'''>")
+							sb.AppendLine("<card id='''carddetail''' title='''" & clsGeneral.FormatForXML(XMLP.cName) & "'''>")
 
 							sb.AppendLine("<table columns='''2''' border='''0'''>")
 							sb.AppendLine("<tr>")
-							sb.AppendLine("<td><a href='''wtai://wp/mc;" & XMLP.cNumber & "'''>" & XMLP.cNumber & "</a></td>")
-							sb.AppendLine(("<td><anchor>" & XMLP.cName & "</anchor></td>"))
+							sb.AppendLine("<td><a href='''wtai://wp/mc;" & clsGeneral.FormatForXML(XMLP.cNumber) & "'''>" & clsGeneral.FormatForXML(XMLP.cNumber) & "</a></td>")
+							sb.AppendLine(("<td><anchor>" & clsGeneral.FormatForXML(XMLP.cName) & "</anchor></td>"))
 							sb.AppendLine("</tr>")
 
 							If XMLP.cCompany.Length > 0 Then
 								sb.AppendLine("<tr><td>")
-								sb.AppendLine(XMLP.cCompany)
+								sb.AppendLine(clsGeneral.FormatForXML(XMLP.cCompany))
 								sb.AppendLine("</td></tr>")
 							End If
 							If XMLP.cEmail.Length > 0 Then
 								sb.AppendLine("<tr><td>")
-								sb.AppendLine(XMLP.cEmail)
+								sb.AppendLine(clsGeneral.FormatForXML(XMLP.cEmail))
 								sb.AppendLine("</td></tr>")
 							End If
 							If XMLP.cAddress.Length > 0 Then
 								sb.AppendLine("<tr><td>")
-								sb.AppendLine(XMLP.cAddress)
+								sb.AppendLine(clsGeneral.FormatForXML(XMLP.cAddress))
 								sb.AppendLine("</td></tr>")
 							End If
 							sb.AppendLine("</table>")
@@ -2062,14 +2062,14 @@ Public Class clsWebClient
 										If p.Number.Trim.Length > 0 Then
 											sb.AppendLine("<tr>")
 											sb.AppendLine("<td><a href='''wtai://wp/mc;" & prepare_number(p.Number, Nothing, np) & "'''>" & p.Number & "</a></td>")
-											sb.AppendLine(("<td><anchor title='''Go'''>" & (p.Company & p.Name).Trim))
+											sb.AppendLine(("<td><anchor title='''Go'''>" & clsGeneral.FormatForXML((p.Company & p.Name).Trim)))
 											sb.AppendLine("<go href='''#card_event'''>")
-											sb.AppendLine(("<setvar name='''cname''' value='''" & p.Name & "'''/>"))
+											sb.AppendLine(("<setvar name='''cname''' value='''" & clsGeneral.FormatForXML(p.Name) & "'''/>"))
 											sb.AppendLine(("<setvar name='''cnumber''' value='''" & prepare_number(p.Number, Nothing, np) & "'''/>"))
-											sb.AppendLine(("<setvar name='''ccompany''' value='''" & p.Company & "'''/>"))
-											sb.AppendLine(("<setvar name='''cattribute''' value='''" & p.AttributeName & "'''/>"))
-											sb.AppendLine(("<setvar name='''caddress''' value='''" & p.Address & "'''/>"))
-											sb.AppendLine(("<setvar name='''cemail''' value='''" & p.Email & "'''/>"))
+											sb.AppendLine(("<setvar name='''ccompany''' value='''" & clsGeneral.FormatForXML(p.Company) & "'''/>"))
+											sb.AppendLine(("<setvar name='''cattribute''' value='''" & clsGeneral.FormatForXML(p.AttributeName) & "'''/>"))
+											sb.AppendLine(("<setvar name='''caddress''' value='''" & clsGeneral.FormatForXML(p.Address) & "'''/>"))
+											sb.AppendLine(("<setvar name='''cemail''' value='''" & clsGeneral.FormatForXML(p.Email) & "'''/>"))
 
 											sb.AppendLine("</go></anchor></td>")
 											sb.AppendLine("</tr>")

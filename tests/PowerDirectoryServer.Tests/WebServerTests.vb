@@ -59,6 +59,9 @@ Public Class WebServerTests
         Dim detail As String = Xml("Aastra/WML/Search.wml?Command=detail&cName=John Smith&cNumber=+49891234&cEmail=js@example.com")
         Assert.Contains("<card id=""carddetail"" title=""John Smith"">", detail)
         Assert.Contains("js@example.com", detail)
+        Dim smithers As New System.Xml.XmlDocument
+        smithers.LoadXml(Xml("Aastra/WML/Search.wml?SearchFor=Smithers"))
+        Assert.Equal("Smithers & Sons <Ltd>", smithers.SelectSingleNode("//setvar[@name='cname']/@value").Value)
     End Sub
 
     <Fact>
